@@ -26,10 +26,14 @@ Module Common
         End Get
     End Property
 
-    Public ReadOnly Property Port() As Integer
+    Public Property Port() As Integer
         Get
             Return _Port
         End Get
+        Set(ByVal value As Integer)
+            _Port = value
+            My.Settings.Port = value
+        End Set
     End Property
 
     Public Property BackColor() As System.Drawing.Color
@@ -51,6 +55,29 @@ Module Common
     ''' Pairs the critical icon with Yes/No and makes No the default, so pressing Enter declines.
     ''' </summary>
     Public Const WarnStyle As MsgBoxStyle = MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2
+
+    ''' <summary>
+    ''' Sets the module's values once, on first use. WMI is missing under Mono, so LocalIP stays
+    ''' empty there.
+    ''' </summary>
+    Sub New()
+        DeviceIP = New Dictionary(Of IPAddress, Thread)
+        table_ip = New Dictionary(Of IPAddress, IPAddress)
+        Try
+            GetAddress()
+        Catch ex As NotImplementedException
+            My.Common.LogWriteExc(ex)
+        End Try
+        _Port = My.Settings.Port
+        ModeStrings = FenveLia.Products.ZENNETIX.LGConst.ModeStrings
+        ' What a sizable window's frame and caption take from its Size.
+        BorderSize = New Size(SystemInformation.FrameBorderSize.Width * 2, SystemInformation.FrameBorderSize.Height * 2 + SystemInformation.CaptionHeight)
+        ErrorTitle = My.Resources.ErrorTitile
+        ConnectError = My.Resources.ConnectErr
+        DeleteTitle = My.Resources.DeleteTitle
+        Connect = My.Resources.Connect
+        Disconnect = My.Resources.Disconnect
+    End Sub
 
     Public Const Timeout As Integer = 1500
     Public Const NetInterval As Integer = 100

@@ -118,13 +118,13 @@ Public NotInheritable Class ListViewItemComparer
         Dim ybytes() As Byte = y.GetAddressBytes
         Dim xnum As Long
         If xbytes.Length = 4 Then
-            xnum = BitConverter.ToInt32(xbytes, 0)
+            xnum = CLng(BitConverter.ToInt32(xbytes, 0)) << 32
         Else
             xnum = BitConverter.ToInt64(xbytes, 0)
         End If
         Dim ynum As Long
         If ybytes.Length = 4 Then
-            ynum = BitConverter.ToInt32(ybytes, 0)
+            ynum = CLng(BitConverter.ToInt32(ybytes, 0)) << 32
         Else
             ynum = BitConverter.ToInt64(ybytes, 0)
         End If
