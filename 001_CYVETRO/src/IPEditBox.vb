@@ -55,6 +55,12 @@ Public Class IPEditBox
 
         'InitializeComponent() 呼び出しの後で初期化を追加します。
         addr = New IPAddress(0)
+        ' Without the native class the address is typed into a text box on the base window.
+        If Not initialized Then
+            box = New TextBox()
+            box.Dock = DockStyle.Fill
+            Controls.Add(box)
+        End If
 
     End Sub
 
@@ -63,7 +69,27 @@ Public Class IPEditBox
     ''' </summary>
     Private addr As IPAddress
     Private initialized As Boolean = False
+    Private box As TextBox
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        ' The base window answers the IPM_ messages from what is typed into its text box.
+        If box IsNot Nothing Then
+            Dim typed As System.Net.IPAddress = Nothing
+            Select Case m.Msg
+                Case IPM_GETADDRESS
+                    If Not System.Net.IPAddress.TryParse(box.Text.Trim(), typed) OrElse typed.AddressFamily <> Sockets.AddressFamily.InterNetwork Then typed = New IPAddress(0)
+                    Marshal.WriteInt32(m.LParam, MAKEIPADDRESS(typed.GetAddressBytes()).ToInt32())
+                    Return
+                Case IPM_SETADDRESS
+                    box.Text = New IPAddress(BitConverter.GetBytes(System.Net.IPAddress.HostToNetworkOrder(m.LParam.ToInt32()))).ToString()
+                    Return
+                Case IPM_CLEARADDRESS
+                    box.Text = ""
+                    Return
+                Case IPM_ISBLANK
+                    m.Result = New IntPtr(If(box.Text.Trim() = "", 1, 0))
+                    Return
+            End Select
+        End If
         ' Field changes come back from the parent as a reflected notify. addr is patched one byte
         ' at a time, where Field is the octet index 0 to 3.
         If m.Msg = &H204E Then 'OCM_NOTIFY
@@ -87,7 +113,10 @@ Public Class IPEditBox
                 icc.dwICC = &H800   'ICC_INTERNET_CLASSES
                 ' dwSize must hold the structure's own size, or the call fails.
                 icc.dwSize = Marshal.SizeOf(icc)
-                initialized = InitCommonControlsEx(icc)
+                Try
+                    initialized = InitCommonControlsEx(icc)
+                Catch ex As DllNotFoundException
+                End Try
             End If
 
             If initialized Then
@@ -104,8 +133,9 @@ Public Class IPEditBox
     <Browsable(True)> _
     Public Overrides Property Text() As String
         Get
-            ' A blank control gives an empty string, not 0.0.0.0.
-            If IsBlank Then Return "" Else Return IPAddress.ToString()
+            ' A blank control gives an empty string, not 0.0.0.0. A control with no window yet is
+            ' blank (and the base CreateParams reads Text while the window is being made).
+            If Not IsHandleCreated OrElse IsBlank Then Return "" Else Return IPAddress.ToString()
         End Get
         Set(ByVal value As String)
             Dim Ip As New IPAddress(0)
