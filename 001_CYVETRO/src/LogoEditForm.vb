@@ -1001,7 +1001,9 @@ Public NotInheritable Class LogoEditForm
                                      ) - 1
       Me.cmbSize.Items(i) = Common.ModeStrings(i)
     Next
-    If Me.picPreview.Image Is Nothing Then
+    ' An image handed in before Load (edit mode); Mono raises Load before the form is visible, so
+    ' the preview is not drawn yet.
+    If imgMixed Is Nothing Then
       Me.chkCorrSD.Checked = My.Settings.SDPixelRate
     Else
       Me.chkCorrSD.Checked = False
@@ -1010,7 +1012,7 @@ Public NotInheritable Class LogoEditForm
     ChgKeyMode = Me.cmbKeyMode.SelectedIndex
     ChgFmt = Me.cmbFormat.SelectedIndex
     ChgSize = Me.cmbSize.SelectedIndex
-    If Me.picPreview.Image IsNot Nothing Then
+    If imgMixed IsNot Nothing Then
       ChangePreview()
       Me.btnPicture.Enabled = True
     Else

@@ -34,6 +34,8 @@ Public NotInheritable Class MainForm
                     ' DeviceIP is keyed by address. mnuDevDel_Click removes the entry using the
                     ' address parsed back from the list row.
                     Common.DeviceIP.Add(.IPAddress, Nothing)
+                    ' The next Add dialog opens on this address.
+                    My.Settings.LastAddress = .IPAddress.ToString
                 End With
                 MenuCheck()
                 lvDevice.AutoResizeColumns(Windows.Forms.ColumnHeaderAutoResizeStyle.HeaderSize)
