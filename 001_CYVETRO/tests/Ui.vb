@@ -57,6 +57,7 @@ Friend Module Ui
             Application.DoEvents()
             Thread.Sleep(20)
         Loop
+        If pending IsNot Nothing Then pending.Throw()
         Return condition()
     End Function
 

@@ -28,6 +28,7 @@ namespace ZennetixUnit {
 		private readonly int[] convFormat = new int[Converters];
 		private readonly string name;
 		private readonly TcpListener listener;
+		private readonly List<TcpClient> clients = new List<TcpClient>();
 		// The logo being uploaded: its slot, format, mode, buffer and the bytes received so far.
 		private int upId = -1, upFormat, upMode, upCount;
 		private byte[] upData;
@@ -60,6 +61,7 @@ namespace ZennetixUnit {
 				try {
 					while (true) {
 						var client = listener.AcceptTcpClient();
+						lock (clients) clients.Add(client);
 						new Thread(() => Serve(client)) { IsBackground = true }.Start();
 					}
 				} catch (SocketException) {
@@ -68,7 +70,14 @@ namespace ZennetixUnit {
 			}) { IsBackground = true }.Start();
 		}
 
-		public void Stop() { listener.Stop(); }
+		/// <summary>The unit goes off: it listens no more and drops its connections.</summary>
+		public void Stop()
+		{
+			listener.Stop();
+			lock (clients) {
+				foreach (var client in clients) client.Close();
+			}
+		}
 
 		private void Serve(TcpClient client)
 		{
