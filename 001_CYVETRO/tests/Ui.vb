@@ -45,7 +45,8 @@ Friend Module Ui
                              done.Set()
                          End Try
                      End Sub)
-            done.Wait()
+            ' A window that never closes fails the test instead of stopping the run.
+            If Not done.Wait(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The test's windows did not finish.")
         End Using
         If failure IsNot Nothing Then failure.Throw()
     End Sub
@@ -62,14 +63,21 @@ Friend Module Ui
     End Function
 
     ''' <summary>
-    ''' Acts once the condition holds. A timer checks it, so that the window's own loop (a
-    ''' ShowDialog) goes on pumping; when the time is up, the failure is kept and the dialogs close.
+    ''' Acts once the condition holds, at two checks in a row (a dialog that has just become visible
+    ''' is not yet in its loop). A timer checks it, so that the window's own loop (a ShowDialog) goes
+    ''' on pumping; when the time is up, the failure is kept and the dialogs close.
     ''' </summary>
     Sub OnceReady(ByVal condition As Func(Of Boolean), ByVal act As Action, Optional ByVal ms As Integer = 30000)
         Dim sw = Stopwatch.StartNew()
-        Dim timer As New Windows.Forms.Timer With {.Interval = 100}
+        Dim held = False
+        Dim timer As New Windows.Forms.Timer With {.Interval = 150}
         AddHandler timer.Tick, Sub()
                                    Dim ready = condition()
+                                   If ready AndAlso Not held Then
+                                       held = True
+                                       Return
+                                   End If
+                                   held = ready
                                    If Not ready AndAlso sw.ElapsedMilliseconds < ms Then Return
                                    timer.Stop()
                                    timer.Dispose()
