@@ -1,5 +1,4 @@
 Imports System.Net
-Imports System.Threading
 Imports FenveLia.Products.ZENNETIX
 Imports FenveLia.Products.ZENNETIX.Controls
 Imports ZennetixUnit

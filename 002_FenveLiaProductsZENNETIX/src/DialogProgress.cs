@@ -19,10 +19,10 @@ namespace FenveLia.Products.ZENNETIX {
 			this.bar.Style = ProgressBarStyle.Continuous;
 			this.Controls.Add(this.bar);
 		}
-		/// <summary>Bytes read so far, kept within Max.</summary>
+		/// <summary>Bytes read so far.</summary>
 		public int Value {
 			get { return this.bar.Value; }
-			set { this.bar.Value = System.Math.Min(value, this.bar.Maximum); }
+			set { this.bar.Value = value; }
 		}
 		/// <summary>Bytes to read.</summary>
 		public int Max {
