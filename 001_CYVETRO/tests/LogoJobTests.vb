@@ -88,14 +88,6 @@ Public Class LogoJobTests
         row.Selected = True
     End Sub
 
-    ''' <summary>Answers the message box that the program shows, with the button of that text.</summary>
-    Private Shared Sub Answer(ByVal button As String)
-        Dim found As Func(Of Button) = Function() Application.OpenForms.Cast(Of Form)() _
-            .Where(Function(f) f.Visible AndAlso f.GetType().Namespace = "System.Windows.Forms") _
-            .SelectMany(Function(f) f.Controls.OfType(Of Button)()).FirstOrDefault(Function(b) b.Text.Replace("&", "") = button)
-        OnceReady(Function() found() IsNot Nothing, Sub() found().PerformClick())
-    End Sub
-
     ''' <summary>Types a file name into the file dialog that the program opens, and takes it.</summary>
     Private Shared Sub PickFile(ByVal path As String)
         OnceReady(Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "DialogForm" AndAlso f.Visible),
@@ -234,6 +226,33 @@ Public Class LogoJobTests
                     Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").PerformClick()
                     Assert.Equal(2, Rows(main).Length)
                     Assert.False(look.GetLogoInfo(1).Enable)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnEditTooBigForTheFreeFlashKeepsTheRowAndTheMenus()
+        Session(Sub(main, unit, look)
+                    Dim before = FreeSpace(main)
+                    ' 960 - 4 - 14 * 64 - 5 * 12 = 0 sectors are free; SD 525 Full needs 12.
+                    Using image As New Bitmap(8, 8)
+                        For id = 10 To 28
+                            look.SendLogoImage(id, image, If(id < 24, Format.HD_1080, Format.SD_525), Mode.Full)
+                            Until(Function() Not look.IsFlashWritng)
+                        Next
+                    End Using
+                    Choose(main, 1)
+                    WhenShown(Of LogoEditForm)(
+                        Sub(edit)
+                            edit.Mode = 0
+                            Answer("OK")
+                            Find(Of Button)(edit, "btnPicture").PerformClick()
+                        End Sub)
+                    Part(Of ToolStripMenuItem)(main, "mnuLogoEdit").PerformClick()
+                    Assert.Contains("1 FIRST 0 0 50 SD 525 1/16", Rows(main))
+                    Assert.Equal(before, FreeSpace(main))
+                    Assert.Equal(Mode.Sixteenth, look.GetLogoInfo(0).Mode)
+                    GetType(MainForm).GetMethod("mnuItemLogo_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing})
+                    Assert.True(Part(Of ToolStripMenuItem)(main, "mnuLogoEdit").Enabled)
                 End Sub)
     End Sub
 
