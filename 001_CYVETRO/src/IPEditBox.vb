@@ -55,13 +55,17 @@ Public Class IPEditBox
 
         'InitializeComponent() 呼び出しの後で初期化を追加します。
         addr = New IPAddress(0)
+
+    End Sub
+
+    Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
         ' Without the native class the address is typed into a text box on the base window.
-        If Not initialized Then
+        If Not initialized AndAlso box Is Nothing Then
             box = New TextBox()
             box.Dock = DockStyle.Fill
             Controls.Add(box)
         End If
-
+        MyBase.OnHandleCreated(e)
     End Sub
 
     ''' <summary>

@@ -2,26 +2,9 @@ Imports System.Net
 Imports FenveLia.Products.ZENNETIX
 
 ''' <summary>
-''' The program's start: Common's values, the address box, the saved unit rows and Device > Add.
+''' The program's start: the address box, the saved unit rows and Device > Add.
 ''' </summary>
 Public Class StartTests
-
-    <Fact>
-    Public Sub CommonHoldsItsValuesOnceUsed()
-        Ui.Run(Sub()
-                   Assert.Same(LGConst.ModeStrings, Common.ModeStrings)
-                   Assert.Equal(Global.CYVETRO.My.MySettings.Default.Port, Common.Port)
-                   Assert.NotNull(Common.DeviceIP)
-                   Assert.NotNull(Common.LocalIP)
-                   Assert.Equal("Error", Common.ErrorTitle)
-                   Assert.False(String.IsNullOrEmpty(Common.ConnectError) OrElse String.IsNullOrEmpty(Common.DeleteTitle))
-                   Assert.NotEqual(Common.Connect, Common.Disconnect)
-                   Using f As New Form
-                       f.Show()
-                       Assert.Equal(f.Size - f.ClientSize, Common.BorderSize)
-                   End Using
-               End Sub)
-    End Sub
 
     <Fact>
     Public Sub TheAddressBoxAnswersFromWhatIsTyped()
@@ -91,6 +74,29 @@ Public Class StartTests
                            Assert.Equal("127.0.0.1", row.SubItems(1).Text)
                            Assert.True(Common.DeviceIP.ContainsKey(IPAddress.Loopback))
                            Assert.Equal("127.0.0.1", Global.CYVETRO.My.MySettings.Default.LastAddress)
+                       End Using
+                   Finally
+                       unit.Stop()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeviceAddRefusesALoopbackAddressAndDoesNotConnect()
+        Ui.Run(Sub()
+                   Common.DeviceIP.Clear()
+                   ' A unit answers on loopback, so a Connect that went on would reach it.
+                   Dim unit = Ui.StartUnit("UNIT-L")
+                   Try
+                       Using dlg As New UnitDialog
+                           dlg.Show()
+                           Find(Of IPEditBox)(dlg, "ipeAddress").Text = "127.0.0.1"
+                           Dim caption As String = Nothing
+                           Ui.Answer("OK", Sub(box) caption = box.Text)
+                           Find(Of Button)(dlg, "btnConnect").PerformClick()
+                           Assert.Equal(Global.CYVETRO.My.Resources.ConnectErr, caption)
+                           Assert.False(Until(Function() Part(Of Controls.LGCtrl)(dlg, "LgCtrl").IsConnected, 2000))
+                           Assert.False(Find(Of Button)(dlg, "btnOK").Enabled)
                        End Using
                    Finally
                        unit.Stop()

@@ -100,6 +100,21 @@ Friend Module Ui
              Sub() act(Application.OpenForms.OfType(Of T)().First(Function(x) x.Visible)))
     End Sub
 
+    ''' <summary>
+    ''' Answers the message box that the program shows, with the button of that text; seen gets the
+    ''' box first.
+    ''' </summary>
+    Sub Answer(ByVal button As String, Optional ByVal seen As Action(Of Form) = Nothing)
+        Dim found As Func(Of Button) = Function() Application.OpenForms.Cast(Of Form)() _
+            .Where(Function(f) f.Visible AndAlso f.GetType().Namespace = "System.Windows.Forms") _
+            .SelectMany(Function(f) f.Controls.OfType(Of Button)()).FirstOrDefault(Function(b) b.Text.Replace("&", "") = button)
+        OnceReady(Function() found() IsNot Nothing,
+                  Sub()
+                      If seen IsNot Nothing Then seen(found().FindForm())
+                      found().PerformClick()
+                  End Sub)
+    End Sub
+
     Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
         Return DirectCast(parent.Controls.Find(name, True).Single(), T)
     End Function
