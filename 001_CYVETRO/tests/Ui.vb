@@ -21,7 +21,12 @@ Friend Module Ui
     Sub New()
         AddHandler Application.ThreadException, Sub(s, e) pending = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(e.Exception)
         Dim worker As New Thread(Sub()
-                                     SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                     ' Mono's first connection to the display fails now and then; the tests then fail on
+                                     ' it at once instead of waiting for a thread that is gone.
+                                     Try
+                                         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                     Catch ex As TypeInitializationException
+                                     End Try
                                      For Each item In work.GetConsumingEnumerable()
                                          item()
                                      Next
