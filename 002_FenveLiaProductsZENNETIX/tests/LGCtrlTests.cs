@@ -105,6 +105,30 @@ namespace FenveLia.Products.ZENNETIX.Tests {
 		}
 
 		[Fact]
+		public void AnImageShorterThanItsSizeEndsInATimeOut()
+		{
+			using (var image = Picture(16, 16)) {
+				Send(1, image, Format.SD_525, Mode.Sixteenth);
+			}
+			// Read as SD 625, the slot's image is shorter than the size asks for, and no more comes.
+			Assert.Throws<TimeoutException>(() => ctrl.GetLogoImage(1, Format.SD_625, Mode.Sixteenth));
+		}
+
+		[Fact]
+		public void AnUploadThatLosesTheUnitIsReported()
+		{
+			Exception thrown = null;
+			using (var threw = new ManualResetEventSlim())
+			using (var image = new Bitmap(8, 8)) {
+				ctrl.ThrewException += (s, e) => { thrown = e.Exception; threw.Set(); };
+				ctrl.SendLogoImage(1, image, Format.HD_1080, Mode.Full);
+				unit.Stop();
+				Assert.True(threw.Wait(10000));
+			}
+			Assert.NotNull(thrown);
+		}
+
+		[Fact]
 		public void DeleteEmptiesSlotsAndInsertersAnswerPerConverter()
 		{
 			using (var image = Picture(16, 16)) {
@@ -137,6 +161,8 @@ namespace FenveLia.Products.ZENNETIX.Tests {
 				Send(0, image, Format.HD_1080, Mode.Full);
 				Assert.Throws<FlashShortageExeption>(() => ctrl.SendLogoImage(20, image, Format.SD_525, Mode.Sixteenth));
 			}
+			// A refused GetLogoInfo, for a slot out of range, reads as an empty slot.
+			Assert.False(ctrl.GetLogoInfo(256).Enable);
 		}
 	}
 }

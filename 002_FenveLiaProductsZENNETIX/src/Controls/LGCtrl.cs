@@ -26,6 +26,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		private const int SendDataSize = 32768;
 		private const int PollInterval = 200;
 		private const int TimeOut = 1800000;
+		private const int ReceiveTimeOut = 30000;
 		private Socket socket = null; // 接続ソケット
 		private int port = 0; // ポート番号
 		private object lockCmd = new object();
@@ -310,6 +311,12 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			                             				           	new TimeoutException(ExceptionMessages.FlashWriteTimeout)));
 			                             			}
 			                             		}
+			                             	} catch(Exception x) {
+			                             		// A lost connection or a failed command is reported
+			                             		// like the time-out, not left to end the process.
+			                             		if (this.threw != null) {
+			                             			this.threw(this, new ThreadExceptionEventArgs(x));
+			                             		}
 			                             	} finally {
 			                             		// Cleared in finally so the flag drops whether the
 			                             		// upload completes, times out or throws.
@@ -351,13 +358,23 @@ namespace FenveLia.Products.ZENNETIX.Controls
 					var sw = Stopwatch.StartNew();
 					do {
 						Application.DoEvents();
+						int count = temp.Count;
 						temp.AddRange(this.RecieveData());
+						// The wait ends once no data has come for ReceiveTimeOut (30 s, as long as
+						// RecieveData waits), so a stalled image does not hold the caller.
+						if (count < temp.Count) {
+							sw.Restart();
+						}
 						progress.Value = temp.Count;
 						progress.Refresh();
 						Thread.Sleep(PollInterval);
-					} while (sw.ElapsedMilliseconds < length && temp.Count < length);
+					} while (sw.ElapsedMilliseconds < ReceiveTimeOut && temp.Count < length);
 					sw.Stop();
 					Debug.Print("Elapsed:" + sw.ElapsedMilliseconds.ToString());
+					// A short image is a failed read, not a picture.
+					if (temp.Count < length) {
+						throw new TimeoutException();
+					}
 					var dest = new Byte[size.Width * size.Height * 4];
 					var image = new Bitmap(size.Width, size.Height, PixelFormat.Format32bppArgb);
 					Byte[] src = temp.ToArray();
@@ -432,10 +449,11 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			list.AddRange(BitConverter.GetBytes(id));
 			Byte[] packet = list.ToArray();
 			var recp = this.SendCommand(packet);
-			if (8 < recp.Length) {
+			if (36 <= recp.Length) {
 				var logo = new LogoData();
 				// Reply fields are Int16 values at offsets 8 to 18, followed by a 16-byte ASCII
-				// name at offset 20.
+				// name at offset 20. A shorter reply, such as a Result error, reads as an empty
+				// slot.
 				logo.Enable = BitConverter.ToInt16(recp, 8) == 1;
 				logo.Position = new Point(BitConverter.ToInt16(recp, 10), BitConverter.ToInt16(recp, 12));
 				logo.KeyLevel = BitConverter.ToInt16(recp, 14);
@@ -509,6 +527,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			                             	try {
 			                             		socket = CreateSocket();
 			                             		socket.Connect(ep);
+			                             		this.Close();
 			                             		this.socket = socket;
 			                             		socket = null;
 			                             		this.Address = ep.Address;
@@ -521,6 +540,10 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			                             			this.threw(this, new ThreadExceptionEventArgs(x));
 			                             		}
 			                             	} finally {
+			                             		// Only a socket that failed to connect is left here.
+			                             		if (socket != null) {
+			                             			socket.Close();
+			                             		}
 			                             		socket = null;
 			                             	}
 			                             });
