@@ -77,7 +77,7 @@ Partial Class BackColorDialog
         resources.ApplyResources(Me.lblBkColor, "lblBkColor")
         Me.lblBkColor.BackColor = Global.CYVETRO.My.MySettings.Default.BackColor
         Me.lblBkColor.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.lblBkColor.DataBindings.Add(New System.Windows.Forms.Binding("BackColor", Global.CYVETRO.My.MySettings.Default, "BackColor", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
+        Me.lblBkColor.DataBindings.Add(New System.Windows.Forms.Binding("BackColor", Global.CYVETRO.My.MySettings.Default, "BackColor", True, System.Windows.Forms.DataSourceUpdateMode.Never))
         Me.lblBkColor.Font = Nothing
         Me.lblBkColor.Name = "lblBkColor"
         '

@@ -84,28 +84,29 @@ Module Common
 
     Private Sub GetAddress()
         Dim sSql As String = "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled=TRUE"
-        Dim searcher As New ManagementObjectSearcher(sSql)
-        Dim colNetCards As ManagementObjectCollection = searcher.Get()
-        Dim UnicastAddr As IPAddress = New IPAddress(0)
-        Dim MaskAddr As IPAddress = New IPAddress(0)
-        For Each objNetCard As ManagementObject In colNetCards
-            Dim AddrList() As String = CType(objNetCard("IPAddress"), String())
-            Dim MaskList() As String = CType(objNetCard("IPSubnet"), String())
-            ' Addresses and masks are paired by index, so an adapter is skipped when the two lists
-            ' differ in length.
-            If AddrList.Length > 0 AndAlso AddrList.Length = MaskList.Length Then
-                For index As Integer = 0 To AddrList.Length - 1
-                    ' If either the address or the mask fails to parse, only that pair is skipped.
-                    If Not String.IsNullOrEmpty(AddrList(index)) AndAlso IPAddress.TryParse(AddrList(index), UnicastAddr) AndAlso IPAddress.TryParse(MaskList(index), MaskAddr) Then
-                        ' Only IPv4 entries are kept. The first adapter to report an address wins,
-                        ' and a later duplicate never overwrites its mask.
-                        If UnicastAddr.AddressFamily = AddressFamily.InterNetwork AndAlso Not table_ip.ContainsKey(UnicastAddr) Then
-                            table_ip.Add(UnicastAddr, MaskAddr)
+        Using searcher As New ManagementObjectSearcher(sSql), colNetCards As ManagementObjectCollection = searcher.Get()
+            Dim UnicastAddr As IPAddress = New IPAddress(0)
+            Dim MaskAddr As IPAddress = New IPAddress(0)
+            For Each objNetCard As ManagementObject In colNetCards
+                Dim AddrList() As String = CType(objNetCard("IPAddress"), String())
+                Dim MaskList() As String = CType(objNetCard("IPSubnet"), String())
+                ' Addresses and masks are paired by index, so an adapter is skipped when the two lists
+                ' differ in length.
+                If AddrList.Length > 0 AndAlso AddrList.Length = MaskList.Length Then
+                    For index As Integer = 0 To AddrList.Length - 1
+                        ' If either the address or the mask fails to parse, only that pair is skipped.
+                        If Not String.IsNullOrEmpty(AddrList(index)) AndAlso IPAddress.TryParse(AddrList(index), UnicastAddr) AndAlso IPAddress.TryParse(MaskList(index), MaskAddr) Then
+                            ' Only IPv4 entries are kept. The first adapter to report an address wins,
+                            ' and a later duplicate never overwrites its mask.
+                            If UnicastAddr.AddressFamily = AddressFamily.InterNetwork AndAlso Not table_ip.ContainsKey(UnicastAddr) Then
+                                table_ip.Add(UnicastAddr, MaskAddr)
+                            End If
                         End If
-                    End If
-                Next
-            End If
-        Next
+                    Next
+                End If
+                objNetCard.Dispose()
+            Next
+        End Using
     End Sub
 
     ''' <summary>

@@ -47,8 +47,10 @@ Public NotInheritable Class ControlDialog
     End Sub
 
     Private Sub timPolling_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timPolling.Tick
+        ' Nothing is polled until a controller is set.
+        If ctrl Is Nothing Then Return
         ' Polling stops while the device is read, so a slow read or the open error box cannot let
-        ' another tick start; Finally restarts it even when the error is rethrown.
+        ' another tick start; Finally restarts it after an error too.
         timPolling.Enabled = False
         Try
             Dim assign As Integer
@@ -72,13 +74,12 @@ Public NotInheritable Class ControlDialog
                 lgDisplay1.Keyer = ctrl.GetKeyerState(0)
                 lgDisplay2.Keyer = ctrl.GetKeyerState(1)
                 ' The device's format code indexes conv_fmt directly: 0 shows "Loss", 29 to 31 are
-                ' the status entries, and a code above 31 throws, which the catch below reports
-                ' and rethrows.
+                ' the status entries, and a code above 31 throws, which the catch below reports.
                 lblFormat1.Text = conv_fmt(ctrl.GetConvFormat(0))
                 lblFormat2.Text = conv_fmt(ctrl.GetConvFormat(1))
             Catch ex As Exception
+                ' Shown only: an error leaving a timer's handler would end the program.
                 MessageBox.Show(ex.Message)
-                Throw
             End Try
         Finally
             timPolling.Enabled = True

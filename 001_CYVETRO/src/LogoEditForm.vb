@@ -36,7 +36,8 @@ Public NotInheritable Class LogoEditForm
 
   ''' <summary>
   ''' Items are 1-based numbers padded to 10 characters, and the getter returns them 0-based, so "
-  ''' 5" gives 4. With nothing selected the getter returns 0.
+  ''' 5" gives 4. With nothing selected the getter returns 0. The setter takes the same 0-based
+  ''' number.
   ''' </summary>
   Friend Property Index() As Integer
     Get
@@ -48,11 +49,11 @@ Public NotInheritable Class LogoEditForm
     End Get
     Set(value As Integer)
       If cmbIndex.Items.Count = 0 Then
-        cmbIndex.Items.Add(value.ToString.PadLeft(10))
+        cmbIndex.Items.Add((value + 1).ToString.PadLeft(10))
         cmbIndex.SelectedIndex = 0
       Else
         value += 1
-        Dim sel As Integer = cmbIndex.FindString(value.ToString)
+        Dim sel As Integer = cmbIndex.FindStringExact(value.ToString.PadLeft(10))
         If sel >= 0 Then
           cmbIndex.SelectedIndex = sel
         Else
@@ -140,20 +141,18 @@ Public NotInheritable Class LogoEditForm
   End Property
 
   ''' <summary>
-  ''' Choose is 1-based, so key mode 0 returns imgMixed.Mixed, 1 returns imgSelf.Mixed and 2 returns
-  ''' imgSelf.Fill. The result is cropped to the region of the current format and size, so an
-  ''' 800-wide image becomes 720 wide in a 720-wide region. Clone copies the pixels, so the returned
-  ''' bitmap stays valid after the source is disposed.
+  ''' sel is 1-based, so key mode 0 returns imgMixed.Mixed, 1 returns imgSelf.Mixed and 2 returns
+  ''' imgSelf.Fill; only that one is made. The result is cropped to the region of the current
+  ''' format and size, so an 800-wide image becomes 720 wide in a 720-wide region. Clone copies the
+  ''' pixels, so the returned bitmap stays valid after the source is disposed.
   ''' </summary>
   Friend Property LogoImage() As Bitmap
     Get
       Dim fmt As Integer = cmbFormat.SelectedIndex
       Dim sel As Double = cmbKeyMode.SelectedIndex + 1
-      Using ResizeImgage As Bitmap = DirectCast(Choose(sel, _
-                                                       imgMixed.Mixed, _
-                                                       imgSelf.Mixed, _
-                                                       imgSelf.Fill), _
-                                                 Bitmap)
+      Using ResizeImgage As Bitmap = If(sel = 1, imgMixed.Mixed, _
+                                        If(sel = 2, imgSelf.Mixed, _
+                                                    imgSelf.Fill))
         Dim region As Size
         Dim size As Size
         region = LGConst.ImageSize(My.Common.ToFormat(fmt), My.Common.ToMode(Me.Mode))
@@ -240,9 +239,11 @@ Public NotInheritable Class LogoEditForm
         ' SD stretching applies only to format indices 0 and 1. Fill and key are stretched
         ' separately and then recombined, so both keep the same size.
         If chkCorrSD.Checked AndAlso (cmbFormat.SelectedIndex < 2) Then
-          Using MixedImage As New FillKeyImage(ImageFill)
-            LoadedImage = New FillKeyImage(StretchImage(MixedImage.Fill), _
-                                          StretchImage(MixedImage.Key) _
+          Using MixedImage As New FillKeyImage(ImageFill), _
+                Fill As Bitmap = MixedImage.Fill, Key As Bitmap = MixedImage.Key, _
+                StretchedFill As Bitmap = StretchImage(Fill), StretchedKey As Bitmap = StretchImage(Key)
+            LoadedImage = New FillKeyImage(StretchedFill, _
+                                          StretchedKey _
                                        )
             ImageFill.Dispose()
             ImageFill = LoadedImage.Mixed
@@ -250,6 +251,8 @@ Public NotInheritable Class LogoEditForm
         Else
           LoadedImage = New FillKeyImage(ImageFill)
         End If
+        ' LoadedImage holds copies of its own, so ImageFill is let go.
+        ImageFill.Dispose()
         ' On the first load, a key file loaded earlier is attached when the image has no key of
         ' its own. On later loads, an image without a key replaces only the fill and keeps the
         ' current key.
@@ -264,6 +267,7 @@ Public NotInheritable Class LogoEditForm
           If (LoadedImage.Key Is Nothing) Then
             imgMixed.ReplaceFill(LoadedImage.Fill)
           Else
+            imgMixed.Dispose()
             imgMixed = LoadedImage
           End If
           imgSelf.Dispose()
@@ -272,6 +276,7 @@ Public NotInheritable Class LogoEditForm
           imgSelf = New FillKeyImage(self, _
                                      CreateSelfKey(self, Color.Black))
         End Using
+        If LoadedImage IsNot imgMixed Then LoadedImage.Dispose()
         UpdateSize()
         Me.btnPicture.Enabled = True
         ' Save stays disabled after a new load; in this form only the LogoImage setter enables it
@@ -378,7 +383,7 @@ Public NotInheritable Class LogoEditForm
   ''' </summary>
   Private Sub ChangePreview()
     Dim Bmp As Bitmap = Nothing
-    ' Key mode is made 1-based here, to match the Choose order in LogoImage.
+    ' Key mode is made 1-based here, to match the order in LogoImage.
     Dim KeyMode As Integer = cmbKeyMode.SelectedIndex + 1
 
     If _DispSize.Width = 0 Then Return
@@ -460,6 +465,7 @@ Public NotInheritable Class LogoEditForm
                         GraphicsUnit.Pixel _
                         )
           End Using
+          Key.Dispose()
         End If
         ' The level scales R, G and B. For example, 50 gives 0.5, so white 255 previews at about
         ' 127.
@@ -728,7 +734,16 @@ Public NotInheritable Class LogoEditForm
       .FileName = CorrectPath(txtTitle.Text) & "_key"
       If .ShowDialog() = Windows.Forms.DialogResult.OK Then
         My.Settings.LastKeySave = .FilterIndex
-        Using SaveImage As Bitmap = imgMixed.Key
+        ' An image without a key of its own is opaque: its key is saved white, as the key preview
+        ' shows it.
+        Dim SaveImage As Bitmap = imgMixed.Key
+        If SaveImage Is Nothing Then
+          SaveImage = imgMixed.Fill
+          Using g As Graphics = Graphics.FromImage(SaveImage)
+            g.Clear(Color.White)
+          End Using
+        End If
+        Using SaveImage
           SaveImage.Save(.FileName, _
                          Imaging.ImageFormat.Bmp
                          )

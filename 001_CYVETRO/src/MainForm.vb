@@ -87,9 +87,9 @@ Public NotInheritable Class MainForm
             .MinimumSize = minSize
             .Width -= 160
             .SetFreeIndex(FreeIndex)
-            ' The dialog works one-based. For example, free slot 0 is shown as index 1 and titled
-            ' "LOGO 001".
-            .Index = newid + 1
+            ' The dialog shows slots one-based. For example, free slot 0 is shown as index 1 and
+            ' titled "LOGO 001".
+            .Index = newid
             .Text = My.Resources.Resources.LogoRegisterMode
             .Format = My.Settings.LastFormat
             .Mode = My.Settings.LastMode
@@ -162,7 +162,7 @@ Public NotInheritable Class MainForm
                     ' The slot was not written, so it stays in FreeIndex and gets no list row.
                     MsgBox(My.Resources.Resources.FlashError, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Resources.Resources.ErrorTitile)
                     .Dispose()
-                    lvDevice.Enabled = True
+                    ResetState()
                     Exit Sub
                 End If
 
@@ -230,7 +230,7 @@ Public NotInheritable Class MainForm
         End Try
         Using editdlg As New LogoEditForm
             With editdlg
-                .Index = index + 1
+                .Index = index
                 .Title = li.Title
                 NetAccess = True
                 .Format = li.Format
@@ -751,6 +751,7 @@ Public NotInheritable Class MainForm
 
         lvDevice.Sorting = st
         lvDevice.ListViewItemSorter = comparer
+        OldColumn = e.Column
         comparer = Nothing
     End Sub
 

@@ -87,6 +87,36 @@ Public Class Targa
         If result.Count > size Then result.RemoveRange(size, result.Count - size)
         Return result.ToArray
     End Function
+    ''' <summary>
+    ''' 32bit画像をRLE方式でエンコードします。Each row becomes packets of at most 128 pixels: a run
+    ''' of equal pixels one run packet, the pixels between runs raw packets.
+    ''' </summary>
+    Private Shared Function EncodeRLE(ByVal data As Byte(), ByVal width As Integer, ByVal height As Integer) As Byte()
+        Dim result As New List(Of Byte)
+        For y As Integer = 0 To height - 1
+            Dim x As Integer = 0
+            Do While x < width
+                Dim p As Integer = y * width + x
+                Dim count As Integer = 1
+                Do While x + count < width AndAlso count < 128 AndAlso BitConverter.ToInt32(data, (p + count) * 4) = BitConverter.ToInt32(data, p * 4)
+                    count += 1
+                Loop
+                If count > 1 Then
+                    result.Add(CByte(127 + count))
+                    result.AddRange(New ArraySegment(Of Byte)(data, p * 4, 4))
+                Else
+                    ' Raw pixels up to the next two equal ones.
+                    Do While x + count < width AndAlso count < 128 AndAlso Not (x + count + 1 < width AndAlso BitConverter.ToInt32(data, (p + count) * 4) = BitConverter.ToInt32(data, (p + count + 1) * 4))
+                        count += 1
+                    Loop
+                    result.Add(CByte(count - 1))
+                    result.AddRange(New ArraySegment(Of Byte)(data, p * 4, count * 4))
+                End If
+                x += count
+            Loop
+        Next
+        Return result.ToArray
+    End Function
     Public Sub Save(ByVal filename As String, Optional ByVal compress As Boolean = False)
         Dim data() As Byte
         Dim header As TargaHeader
@@ -125,6 +155,7 @@ Public Class Targa
             Dim bitmapData As System.Drawing.Imaging.BitmapData = _image.LockBits(New Rectangle(0, 0, _image.Width, _image.Height), System.Drawing.Imaging.ImageLockMode.ReadOnly, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
             Marshal.Copy(bitmapData.Scan0, data, 0, data.Length)
             _image.UnlockBits(bitmapData)
+            If compress Then data = EncodeRLE(data, _image.Width, _image.Height)
             fs.Write(data, 0, data.Length)
 
             Dim footer As TargaFooter
@@ -200,6 +231,8 @@ Public Class Targa
             Finally
                 Marshal.FreeHGlobal(p)
             End Try
+            ' The image ID field, ID bytes long, lies between the header and the pixels.
+            fs.Seek(_header.ID, SeekOrigin.Current)
 
             'イメージファイルタイプ見る
             If _header.ImageType = ImageType.NoImage Then Throw New ArgumentException
@@ -230,8 +263,12 @@ Public Class Targa
         Dim ibd As System.Drawing.Imaging.BitmapData
         ibd = _image.LockBits(New Rectangle(0, 0, _image.Width, _image.Height), Imaging.ImageLockMode.WriteOnly, _image.PixelFormat)
         Try
-            Dim copyLength As Integer = Math.Min(data.Length, Math.Abs(ibd.Stride) * ibd.Height)
-            Marshal.Copy(data, 0, ibd.Scan0, copyLength)
+            ' Rows are packed in the file, but each starts Stride bytes after the last in the bitmap,
+            ' which pads a 24-bit row to a multiple of four bytes.
+            Dim rowLength As Integer = (_image.Width * _header.Pixels) >> 3
+            For y As Integer = 0 To _image.Height - 1
+                Marshal.Copy(data, y * rowLength, IntPtr.Add(ibd.Scan0, y * ibd.Stride), rowLength)
+            Next
         Finally
             _image.UnlockBits(ibd)
         End Try

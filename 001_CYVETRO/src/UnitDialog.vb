@@ -158,7 +158,7 @@ Public NotInheritable Class UnitDialog
         '現在のステータス返す
         unitname = LgCtrl.GetUnitName
         txtClient.Text = unitname
-        info = New UnitInfo(unitname, ipeAddress.IPAddress)
+        info = New UnitInfo(unitname, LgCtrl.Address)
         btnOK.Enabled = True
     End Sub
 

@@ -59,15 +59,42 @@ Public Class ImageRulesTests
         Dim file = Path.GetTempFileName()
         Try
             Using src = Argb(7, 5)
-                Using tga As New Targa(src)
-                    tga.Save(file)
-                End Using
-                Using back As New Targa(file)
-                    Assert.Equal(src.Size, back.Image.Size)
-                    For Each p In {New Point(0, 0), New Point(6, 4), New Point(3, 1)}
-                        Assert.Equal(src.GetPixel(p.X, p.Y), back.Image.GetPixel(p.X, p.Y))
-                    Next
-                End Using
+                ' Row 1 is one colour, a run in the compressed file; in the other rows every pixel
+                ' differs.
+                For x = 0 To 6
+                    src.SetPixel(x, 1, Color.FromArgb(90, 10, 20, 30))
+                Next
+                For Each compress In {False, True}
+                    Using tga As New Targa(src)
+                        tga.Save(file, compress)
+                    End Using
+                    Using back As New Targa(file)
+                        Assert.Equal(src.Size, back.Image.Size)
+                        For Each p In {New Point(0, 0), New Point(6, 4), New Point(3, 1)}
+                            Assert.Equal(src.GetPixel(p.X, p.Y), back.Image.GetPixel(p.X, p.Y))
+                        Next
+                    End Using
+                Next
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TargaSkipsTheIdFieldAndReads24BitRowsOfAnyWidth()
+        ' 3x2, 24-bit raw, origin top left, behind a 4-byte image ID: rows of 9 bytes each.
+        Dim data As New List(Of Byte)({4, 0, 2, 0, 0, 0, 0, 0, 0, 0, 0, 0, 3, 0, 2, 0, 24, &H20})
+        data.AddRange(Text.Encoding.ASCII.GetBytes("LOGO"))
+        data.AddRange({255, 0, 0, 0, 255, 0, 0, 0, 255})
+        data.AddRange({0, 0, 0, 255, 255, 255, 0, 255, 255})
+        Dim file = Path.GetTempFileName()
+        Try
+            IO.File.WriteAllBytes(file, data.ToArray())
+            Using tga As New Targa(file)
+                Assert.Equal(Color.Red.ToArgb(), tga.Image.GetPixel(2, 0).ToArgb())
+                Assert.Equal(Color.Black.ToArgb(), tga.Image.GetPixel(0, 1).ToArgb())
+                Assert.Equal(Color.Yellow.ToArgb(), tga.Image.GetPixel(2, 1).ToArgb())
             End Using
         Finally
             IO.File.Delete(file)

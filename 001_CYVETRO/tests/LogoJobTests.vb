@@ -230,6 +230,58 @@ Public Class LogoJobTests
     End Sub
 
     <Fact>
+    Public Sub ALogoTheFlashFailsToWriteAddsNoRowAndLeavesTheMenusOn()
+        Session(Sub(main, unit, look)
+                    unit.FlashFails = True
+                    WhenShown(Of LogoEditForm)(
+                        Sub(edit)
+                            edit.LogoImage = Picture(64, 32)
+                            Answer("OK")
+                            edit.DialogResult = DialogResult.OK
+                        End Sub)
+                    Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").PerformClick()
+                    Assert.Equal(2, Rows(main).Length)
+                    Assert.False(main.UseWaitCursor)
+                    GetType(MainForm).GetMethod("mnuItemLogo_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing})
+                    Assert.True(Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").Enabled)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheLogoNumberIsSetAsItIsRead()
+        Ui.Run(Sub()
+                   Using edit As New LogoEditForm
+                       edit.Index = 4
+                       Assert.Equal(4, edit.Index)
+                   End Using
+                   Using edit As New LogoEditForm
+                       edit.SetFreeIndex(New List(Of Integer) From {7, 2, 5})
+                       edit.Index = 5
+                       Assert.Equal(5, edit.Index)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnImageWithoutAKeyOfItsOwnSavesAWhiteKey()
+        Dim key = IO.Path.GetTempFileName() + ".bmp"
+        Ui.Run(Sub()
+                   Using edit As New LogoEditForm, image As New Bitmap(20, 10, Imaging.PixelFormat.Format24bppRgb)
+                       edit.LogoImage = image
+                       edit.MixMode = 0
+                       edit.Show()
+                       PickFile(key)
+                       Find(Of Button)(edit, "btnSaveKey").PerformClick()
+                   End Using
+                   Using saved As New Bitmap(key)
+                       Assert.Equal(New Size(20, 10), saved.Size)
+                       Assert.Equal(Color.White.ToArgb(), saved.GetPixel(5, 5).ToArgb())
+                   End Using
+               End Sub)
+        IO.File.Delete(key)
+    End Sub
+
+    <Fact>
     Public Sub AnEditTooBigForTheFreeFlashKeepsTheRowAndTheMenus()
         Session(Sub(main, unit, look)
                     Dim before = FreeSpace(main)
@@ -286,6 +338,38 @@ Public Class LogoJobTests
     End Sub
 
     <Fact>
+    Public Sub LogoControlPollsOnlyWithAUnitAndShowsItsReadErrors()
+        Ui.Run(Sub()
+                   Dim unit = Ui.StartUnit("CTRL-UNIT")
+                   Dim ctrl As New LGCtrl()
+                   Try
+                       ctrl.Connect(IPAddress.Loopback, unit.Port)
+                       Dim shown = False
+                       Answer("OK", Sub(box) shown = True)
+                       ' With no controller the dialog polls nothing, and shows no error.
+                       Using idle As New ControlDialog
+                           Dim polls = 0
+                           AddHandler Part(Of Windows.Forms.Timer)(idle, "timPolling").Tick, Sub() polls += 1
+                           idle.Show()
+                           Assert.True(Until(Function() polls >= 2 OrElse shown))
+                           Assert.False(shown)
+                       End Using
+                       ' The unit goes off: the failed read is shown, and the dialog stays.
+                       Using dlg As New ControlDialog
+                           dlg.Control = ctrl
+                           dlg.Show()
+                           unit.Stop()
+                           Assert.True(Until(Function() shown))
+                           Assert.True(dlg.Visible)
+                       End Using
+                   Finally
+                       ctrl.Close()
+                       unit.Stop()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AColumnHeaderSortsTheListAndAgainReverses()
         Session(Sub(main, unit, look)
                     Dim click = GetType(MainForm).GetMethod("lvLogoInfo_ColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -318,6 +402,13 @@ Public Class LogoJobTests
                    End Using
                    Global.CYVETRO.My.MySettings.Default.Save()
                    Global.CYVETRO.My.MySettings.Default.Reload()
+                   Assert.Equal(Color.Teal.ToArgb(), Common.BackColor.ToArgb())
+                   ' A colour picked and then cancelled is not kept.
+                   Using dlg As New BackColorDialog
+                       dlg.Show()
+                       Find(Of Label)(dlg, "lblBkColor").BackColor = Color.Olive
+                       Find(Of Button)(dlg, "Cancel_Button").PerformClick()
+                   End Using
                    Assert.Equal(Color.Teal.ToArgb(), Common.BackColor.ToArgb())
                    Using edit As New LogoEditForm
                        edit.Show()

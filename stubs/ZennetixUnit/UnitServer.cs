@@ -43,6 +43,9 @@ namespace ZennetixUnit {
 
 		public int Port { get { return ((IPEndPoint)listener.LocalEndpoint).Port; } }
 
+		/// <summary>A flash that fails to write: an upload that ends leaves its slot empty.</summary>
+		public bool FlashFails { get; set; }
+
 		[DllImport("libc")]
 		private static extern int setsockopt(IntPtr socket, int level, int name, ref int value, int length);
 
@@ -164,7 +167,7 @@ namespace ZennetixUnit {
 						upCount += k;
 						if (upCount == upData.Length) {
 							var done = slots[upId];
-							done.Enable = true;
+							done.Enable = !FlashFails;
 							done.Format = (short)upFormat;
 							done.Mode = (short)upMode;
 							done.Image = upData;
