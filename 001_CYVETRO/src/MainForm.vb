@@ -867,6 +867,11 @@ Public NotInheritable Class MainForm
     End Function
 
     Private Sub LgCtrl_ThrewException(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs) Handles LgCtrl.ThrewException
+        If InvokeRequired Then
+            ' Raised on the upload's pool thread; the error box belongs to the window's thread.
+            Invoke(New Action(Of Object, System.Threading.ThreadExceptionEventArgs)(AddressOf LgCtrl_ThrewException), sender, e)
+            Exit Sub
+        End If
         If e.Exception IsNot Nothing Then
             ErrorDialog(e.Exception.Message, Common.ErrorTitle)
             My.Common.LogWriteExc(e.Exception)
