@@ -206,44 +206,37 @@ Public Class LogoJobTests
     End Sub
 
     <Fact>
-    Public Sub ALogoTooBigForTheFreeFlashAddsNoRow()
+    Public Sub ALogoTheUnitDoesNotTakeAddsNoRowAndLeavesTheMenusOn()
         Session(Sub(main, unit, look)
+                    Dim refused = Sub()
+                                      WhenShown(Of LogoEditForm)(
+                                          Sub(edit)
+                                              edit.Format = 2
+                                              edit.Mode = 0
+                                              edit.LogoImage = Picture(64, 32)
+                                              Answer("OK")
+                                              edit.DialogResult = DialogResult.OK
+                                          End Sub)
+                                      Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").PerformClick()
+                                      Assert.Equal(2, Rows(main).Length)
+                                      Assert.False(look.GetLogoInfo(1).Enable)
+                                      Assert.False(main.UseWaitCursor)
+                                      GetType(MainForm).GetMethod("mnuItemLogo_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing})
+                                      Assert.True(Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").Enabled)
+                                  End Sub
+                    ' A flash that fails to write.
+                    unit.FlashFails = True
+                    refused()
+                    unit.FlashFails = False
+                    ' A logo too big for the free flash: 960 - 4 - 14 * 64 = 60 sectors are free; HD
+                    ' 1080 Full needs 64.
                     Using image As New Bitmap(8, 8)
                         For id = 10 To 23
                             look.SendLogoImage(id, image, Format.HD_1080, Mode.Full)
                             Until(Function() Not look.IsFlashWritng)
                         Next
                     End Using
-                    ' 960 - 4 - 14 * 64 = 60 sectors are free; HD 1080 Full needs 64.
-                    WhenShown(Of LogoEditForm)(
-                        Sub(edit)
-                            edit.Format = 2
-                            edit.Mode = 0
-                            edit.LogoImage = Picture(64, 32)
-                            Answer("OK")
-                            edit.DialogResult = DialogResult.OK
-                        End Sub)
-                    Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").PerformClick()
-                    Assert.Equal(2, Rows(main).Length)
-                    Assert.False(look.GetLogoInfo(1).Enable)
-                End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub ALogoTheFlashFailsToWriteAddsNoRowAndLeavesTheMenusOn()
-        Session(Sub(main, unit, look)
-                    unit.FlashFails = True
-                    WhenShown(Of LogoEditForm)(
-                        Sub(edit)
-                            edit.LogoImage = Picture(64, 32)
-                            Answer("OK")
-                            edit.DialogResult = DialogResult.OK
-                        End Sub)
-                    Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").PerformClick()
-                    Assert.Equal(2, Rows(main).Length)
-                    Assert.False(main.UseWaitCursor)
-                    GetType(MainForm).GetMethod("mnuItemLogo_Opening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing})
-                    Assert.True(Part(Of ToolStripMenuItem)(main, "mnuLogoAdd").Enabled)
+                    refused()
                 End Sub)
     End Sub
 
