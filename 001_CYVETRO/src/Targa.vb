@@ -88,8 +88,8 @@ Public Class Targa
         Return result.ToArray
     End Function
     ''' <summary>
-    ''' 32bit画像をRLE方式でエンコードします。Each row becomes packets of at most 128 pixels: a run
-    ''' of equal pixels one run packet, the pixels between runs raw packets.
+    ''' Encodes 32-bit pixels as RLE, row by row, in packets of at most 128 pixels: a run of equal
+    ''' pixels becomes one run packet, the pixels between runs raw packets.
     ''' </summary>
     Private Shared Function EncodeRLE(ByVal data As Byte(), ByVal width As Integer, ByVal height As Integer) As Byte()
         Dim result As New List(Of Byte)
