@@ -8,4 +8,4 @@ dotnet build ZENNETIX.slnx -nologo -v q
 ${UNIT_NETNS:+ip netns exec "$UNIT_NETNS"} mono stubs/ZennetixUnit/bin/Debug/net48/ZennetixUnit.exe "$@" &
 unit=$!
 trap 'kill $unit' EXIT
-mono 001_CYVETRO/src/bin/Debug/net48/CYVETRO.exe
+mono CYVETRO/bin/Debug/net48/CYVETRO.exe
