@@ -7,13 +7,13 @@ namespace FenveLia.Products.ZENNETIX {
 		internal const string validChars = " !\"%&'()*+,.-/;:<=>?0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz";
 		public const int MaxSectors = 240 * 4;
 
-		private static Size[][] size = new Size[][] {
+		private static Size[][] sizes = new Size[][] {
 			new Size[4],
 			new Size[4],
 			new Size[4],
 			new Size[4],
 		};
-		private static Size[][] size2 = new Size[][] {
+		private static Size[][] rectPixelSizes = new Size[][] {
 			new []{
 				new Size(648, 486),
 				new Size(320, 240),
@@ -28,7 +28,7 @@ namespace FenveLia.Products.ZENNETIX {
 			},
 		};
 
-		private static Size[] fsize = new []{
+		private static Size[] fullSizes = new []{
 			new Size(720, 487),
 			new Size(720, 576),
 			new Size(1920, 1080),
@@ -70,16 +70,16 @@ namespace FenveLia.Products.ZENNETIX {
 			var f = (int)format;
 			// A negative format or mode falls back to SD 525 Full.
 			if (f < 0 || (int)mode < 0) {
-				return size[0][0];
+				return sizes[0][0];
 			}
 
 			switch (f) {
 				case 0:
 				case 1:
 					// Only the SD formats have separate rectangular-pixel sizes.
-					return rectPixel ? size2[f][(int)mode] : size[f][(int)mode];
+					return rectPixel ? rectPixelSizes[f][(int)mode] : sizes[f][(int)mode];
 				default:
-					return size[f][(int)mode];
+					return sizes[f][(int)mode];
 			}
 		}
 
@@ -87,9 +87,9 @@ namespace FenveLia.Products.ZENNETIX {
 			for (var f = 0; f < 4; f++) {
 				for (var m = 0; m < 4; m++) {
 					// Divides with rounding up, so 1920/3 gives 640 and 487/2 gives 244.
-					var w = (fsize[f].Width + m) / (m + 1);
-					var h = (fsize[f].Height + m) / (m + 1);
-					size[f][m] = new Size(w, h);
+					var w = (fullSizes[f].Width + m) / (m + 1);
+					var h = (fullSizes[f].Height + m) / (m + 1);
+					sizes[f][m] = new Size(w, h);
 				}
 			}
 		}
@@ -97,7 +97,7 @@ namespace FenveLia.Products.ZENNETIX {
 		public static int MaxLogos(Format format, Mode mode) {
 			// Both SD formats are counted at the SD 625 size and both HD formats at the HD 1080
 			// size. HD Full gives 960/64 = 15 logos.
-			return MaxSectors / GetNeedSectors((Format)(format < Format.HD_1080 ? Format.SD_625 : Format.HD_1080), mode);
+			return MaxSectors / GetNeedSectors(format < Format.HD_1080 ? Format.SD_625 : Format.HD_1080, mode);
 		}
 
 		internal static byte[] GetBytes(this Command command) { return BitConverter.GetBytes((int)command); }
