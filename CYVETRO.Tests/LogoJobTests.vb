@@ -24,7 +24,7 @@ Public Class LogoJobTests
         Using image = Picture(100, 60)
             ctrl.SendLogoImage(id, image, Format.SD_525, mode)
         End Using
-        Until(Function() Not ctrl.IsFlashWritng)
+        Until(Function() Not ctrl.IsFlashWriting)
         ctrl.SetLogoName(id, title)
         ctrl.SetPosition(id, New Point(10 * id, 4 * id))
         ctrl.SetKeyLevel(id, 50 + id)
@@ -233,7 +233,7 @@ Public Class LogoJobTests
                     Using image As New Bitmap(8, 8)
                         For id = 10 To 23
                             look.SendLogoImage(id, image, Format.HD_1080, Mode.Full)
-                            Until(Function() Not look.IsFlashWritng)
+                            Until(Function() Not look.IsFlashWriting)
                         Next
                     End Using
                     refused()
@@ -282,7 +282,7 @@ Public Class LogoJobTests
                     Using image As New Bitmap(8, 8)
                         For id = 10 To 28
                             look.SendLogoImage(id, image, If(id < 24, Format.HD_1080, Format.SD_525), Mode.Full)
-                            Until(Function() Not look.IsFlashWritng)
+                            Until(Function() Not look.IsFlashWriting)
                         Next
                     End Using
                     Choose(main, 1)

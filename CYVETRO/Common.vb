@@ -72,7 +72,7 @@ Module Common
         ModeStrings = FenveLia.Products.ZENNETIX.LGConst.ModeStrings
         ' What a sizable window's frame and caption take from its Size.
         BorderSize = New Size(SystemInformation.FrameBorderSize.Width * 2, SystemInformation.FrameBorderSize.Height * 2 + SystemInformation.CaptionHeight)
-        ErrorTitle = My.Resources.ErrorTitile
+        ErrorTitle = My.Resources.ErrorTitle
         ConnectError = My.Resources.ConnectErr
         DeleteTitle = My.Resources.DeleteTitle
         Connect = My.Resources.Connect
@@ -112,7 +112,7 @@ Module Common
     ''' <summary>
     ''' Button2 (No) is the default, so pressing Enter does not confirm the action.
     ''' </summary>
-    Public Function WaringDialog(ByVal Message As String, ByVal Title As String) As DialogResult
+    Public Function WarningDialog(ByVal Message As String, ByVal Title As String) As DialogResult
 
         Return System.Windows.Forms.MessageBox.Show(Message, Title, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
 

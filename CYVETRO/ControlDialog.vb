@@ -38,11 +38,11 @@ Public NotInheritable Class ControlDialog
     End Sub
 #End Region
 #Region "ロゴ位置・キーヤ設定"
-    Private Sub lgDisplay1_InserterChenged(ByVal sender As Object, ByVal e As EventArgs) Handles lgDisplay1.AssignChenged, lgDisplay1.KeyerChanged
+    Private Sub lgDisplay1_InserterChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lgDisplay1.AssignChanged, lgDisplay1.KeyerChanged
         ' Channel 0 is sent both its assignment and keyer whenever either one changes.
         ctrl.SetInserter(0, lgDisplay1.Assign, lgDisplay1.Keyer)
     End Sub
-    Private Sub lgDisplay2_InserterChenged(ByVal sender As Object, ByVal e As EventArgs) Handles lgDisplay2.AssignChenged, lgDisplay2.KeyerChanged
+    Private Sub lgDisplay2_InserterChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lgDisplay2.AssignChanged, lgDisplay2.KeyerChanged
         ctrl.SetInserter(1, lgDisplay2.Assign, lgDisplay2.Keyer)
     End Sub
 

@@ -213,7 +213,7 @@ Public Class IPEditBox
         End Get
     End Property
     ''' <summary>
-    ''' Specifies the range of accepted values fenvelia given field.
+    ''' Specifies the range of accepted values for a given field.
     ''' </summary>
     ''' <param name="Field">Indicates the field for which the accepted range of values is set. This member must be 0, 1, 2, or 3. 0 corresponds to the first field of the control.</param>
     ''' <value>Specifies the lower limit of the accepted range of values for the field. This member must be between 0 and 255.</value>

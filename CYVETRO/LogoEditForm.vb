@@ -15,7 +15,7 @@ Public NotInheritable Class LogoEditForm
   Private MousePos As Point
   Private ReadFile As Boolean = False
   ''' <summary>
-  ''' Combo indices taken at Load; LogoChandged compares the current selections against them.
+  ''' Combo indices taken at Load; LogoChanged compares the current selections against them.
   ''' </summary>
   Private ChgKeyMode, ChgFmt, ChgSize As Integer
   ''' <summary>
@@ -150,15 +150,15 @@ Public NotInheritable Class LogoEditForm
     Get
       Dim fmt As Integer = cmbFormat.SelectedIndex
       Dim sel As Double = cmbKeyMode.SelectedIndex + 1
-      Using ResizeImgage As Bitmap = If(sel = 1, imgMixed.Mixed, _
+      Using ResizeImage As Bitmap = If(sel = 1, imgMixed.Mixed, _
                                         If(sel = 2, imgSelf.Mixed, _
                                                     imgSelf.Fill))
         Dim region As Size
         Dim size As Size
         region = LGConst.ImageSize(My.Common.ToFormat(fmt), My.Common.ToMode(Me.Mode))
-        size.Width = Math.Min(ResizeImgage.Width, region.Width)
-        size.Height = Math.Min(ResizeImgage.Height, region.Height)
-        Return ResizeImgage.Clone(New Rectangle(0, 0, size.Width, size.Height), _
+        size.Width = Math.Min(ResizeImage.Width, region.Width)
+        size.Height = Math.Min(ResizeImage.Height, region.Height)
+        Return ResizeImage.Clone(New Rectangle(0, 0, size.Width, size.Height), _
                                                 PixelFormat.Format32bppArgb)
 
       End Using
@@ -187,7 +187,7 @@ Public NotInheritable Class LogoEditForm
   ''' True once any file has been loaded, or when key mode, format or size differs from its value at
   ''' Load.
   ''' </summary>
-  Friend ReadOnly Property LogoChandged() As Boolean
+  Friend ReadOnly Property LogoChanged() As Boolean
     Get
       If Not ReadFile AndAlso _
          (cmbKeyMode.SelectedIndex = ChgKeyMode) AndAlso _
@@ -310,7 +310,7 @@ Public NotInheritable Class LogoEditForm
 
   ''' <summary>
   ''' Maps the preview box offset from panel pixels to display pixels. For example, Left 100 in a
-  ''' 360 panel fenvelia 720 display gives 200. The result is only used to clamp the numeric boxes.
+  ''' 360 panel for a 720 display gives 200. The result is only used to clamp the numeric boxes.
   ''' </summary>
   Private Sub CalcPosition()
     If (Me.picPreview.Image Is Nothing) Then Return
@@ -656,7 +656,7 @@ Public NotInheritable Class LogoEditForm
             MousePos.X = e.X
           Else
             ' Converts the panel offset to display pixels. For example, Left 100 in a 360-wide
-            ' panel fenvelia 720-wide display gives 200.
+            ' panel for a 720-wide display gives 200.
             NewPos.X = CInt(((.Left + dif.X) * DispSize.Width) / pnlPreview.Width)
           End If
         End If
@@ -1023,7 +1023,7 @@ Public NotInheritable Class LogoEditForm
     Else
       Me.chkCorrSD.Checked = False
     End If
-    ' Snapshot taken for LogoChandged.
+    ' Snapshot taken for LogoChanged.
     ChgKeyMode = Me.cmbKeyMode.SelectedIndex
     ChgFmt = Me.cmbFormat.SelectedIndex
     ChgSize = Me.cmbSize.SelectedIndex
@@ -1191,10 +1191,10 @@ Public NotInheritable Class LogoEditForm
   ''' <summary>
   ''' Every character not allowed in a file name becomes a space, and the result is trimmed.
   ''' </summary>
-  Private Shared Function CorrectPath(filennmae As String) As String
-    Dim fixedName As String = filennmae
-    For Each charactor As Char In IO.Path.GetInvalidFileNameChars()
-      fixedName = fixedName.Replace(charactor, " "c)
+  Private Shared Function CorrectPath(fileName As String) As String
+    Dim fixedName As String = fileName
+    For Each character As Char In IO.Path.GetInvalidFileNameChars()
+      fixedName = fixedName.Replace(character, " "c)
     Next
     Return fixedName.Trim()
   End Function

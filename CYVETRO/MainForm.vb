@@ -118,12 +118,12 @@ Public NotInheritable Class MainForm
                     ResetState()
                     Exit Sub
                 Catch ex As FieldAccessException
-                    MessageBox.Show(ex.Message, My.Resources.Resources.ErrorTitile, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(ex.Message, My.Resources.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ResetState()
                     Exit Sub
                 Catch ex As Exception
                     My.Common.LogWriteExc(ex)
-                    MessageBox.Show(ex.Message, My.Resources.Resources.ErrorTitile, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(ex.Message, My.Resources.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ResetState()
                     Exit Sub
                 End Try
@@ -133,7 +133,7 @@ Public NotInheritable Class MainForm
                 ' Polls every 500 ms until the unit finishes writing flash. DoEvents keeps both
                 ' windows painting, while the disabled device list and NetAccess block other
                 ' commands.
-                While LgCtrl.IsFlashWritng
+                While LgCtrl.IsFlashWriting
                     Me.Refresh()
                     wf.Refresh()
                     Windows.Forms.Application.DoEvents()
@@ -160,7 +160,7 @@ Public NotInheritable Class MainForm
                     My.Settings.LastMode = li.Mode
                 Else
                     ' The slot was not written, so it stays in FreeIndex and gets no list row.
-                    MsgBox(My.Resources.Resources.FlashError, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Resources.Resources.ErrorTitile)
+                    MsgBox(My.Resources.Resources.FlashError, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Resources.Resources.ErrorTitle)
                     .Dispose()
                     ResetState()
                     Exit Sub
@@ -199,7 +199,7 @@ Public NotInheritable Class MainForm
                 ' The slot is read before deleting, because its format and mode decide how many
                 ' sectors go back to the free-space bar.
                 Dim li = LgCtrl.GetLogoInfo(idx)
-                result = MsgBox(String.Format(My.Resources.Resources.LogoDetete, idx + 1), MsgBoxStyle.Information Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Common.DeleteTitle)
+                result = MsgBox(String.Format(My.Resources.Resources.LogoDelete, idx + 1), MsgBoxStyle.Information Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, Common.DeleteTitle)
                 If result = MsgBoxResult.Yes Then
                     LgCtrl.Delete(idx)
                     FreeIndex.Add(idx)
@@ -267,7 +267,7 @@ Public NotInheritable Class MainForm
                     Dim Send As Boolean
                     ' The image is only resent when it changed. The name, position and key level
                     ' are always rewritten.
-                    If .LogoChandged Then
+                    If .LogoChanged Then
                         Try
                             LgCtrl.SendLogoImage(index, .LogoImage, My.Common.ToFormat(.Format), My.Common.ToMode(.Mode))
                             Send = True
@@ -276,7 +276,7 @@ Public NotInheritable Class MainForm
                             ResetState()
                             Exit Sub
                         Catch ex As FieldAccessException
-                            MessageBox.Show(ex.Message, My.Resources.Resources.ErrorTitile, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(ex.Message, My.Resources.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             ResetState()
                             Exit Sub
                         End Try
@@ -284,7 +284,7 @@ Public NotInheritable Class MainForm
                         Using wf As New WaitForm
                             wf.Show()
                             wf.Refresh()
-                            While LgCtrl.IsFlashWritng
+                            While LgCtrl.IsFlashWriting
                                 Me.Refresh()
                                 wf.Refresh()
                                 Windows.Forms.Application.DoEvents()
@@ -707,7 +707,7 @@ Public NotInheritable Class MainForm
     End Sub
 
     Private Sub mnuLogoClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoClear.Click
-        Dim dresult = WaringDialog(My.Resources.Resources.LogoClear, Common.DeleteTitle)
+        Dim dresult = WarningDialog(My.Resources.Resources.LogoClear, Common.DeleteTitle)
         If dresult = Windows.Forms.DialogResult.Yes Then
             Try
                 LgCtrl.Delete()

@@ -38,8 +38,8 @@ namespace FenveLia.Products.ZENNETIX.Tests {
 		{
 			ctrl.SendLogoImage(id, image, format, mode);
 			var sw = Stopwatch.StartNew();
-			while (ctrl.IsFlashWritng && sw.ElapsedMilliseconds < 60000) Thread.Sleep(50);
-			Assert.False(ctrl.IsFlashWritng);
+			while (ctrl.IsFlashWriting && sw.ElapsedMilliseconds < 60000) Thread.Sleep(50);
+			Assert.False(ctrl.IsFlashWriting);
 		}
 
 		[Fact]
@@ -154,7 +154,7 @@ namespace FenveLia.Products.ZENNETIX.Tests {
 		public void TheUnitsRefusalsBecomeExceptions()
 		{
 			Assert.Throws<ParameterOutOfRangeExeption>(() => ctrl.SendLogoImage(256, new Bitmap(8, 8), Format.SD_525, Mode.Full));
-			Assert.False(ctrl.IsFlashWritng);
+			Assert.False(ctrl.IsFlashWriting);
 			using (var image = new Bitmap(8, 8)) {
 				for (var id = 0; id < LGConst.MaxLogos(Format.HD_1080, Mode.Full); id++) Send(id, image, Format.HD_1080, Mode.Full);
 				// Rewriting a slot gives its own sectors back first, so only a new slot is refused.

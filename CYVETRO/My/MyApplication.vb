@@ -22,7 +22,7 @@ Partial Class MyApplication
         ' Exact type match: only TimeoutException itself is shown to the user, not types derived
         ' from it.
         If (e.Exception.GetType().Equals(GetType(System.TimeoutException))) Then
-            Call MessageBox.Show(e.Exception.Message, My.Resources.ErrorTitile, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+            Call MessageBox.Show(e.Exception.Message, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End If
     End Sub
     Private Shared Sub UpdateConfig()

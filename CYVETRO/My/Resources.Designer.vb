@@ -26,9 +26,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property ErrorTitile() As String
+        Friend ReadOnly Property ErrorTitle() As String
             Get
-                Return ResourceManager.GetString("ErrorTitile")
+                Return ResourceManager.GetString("ErrorTitle")
             End Get
         End Property
 
@@ -92,9 +92,9 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property LogoDetete() As String
+        Friend ReadOnly Property LogoDelete() As String
             Get
-                Return ResourceManager.GetString("LogoDetete")
+                Return ResourceManager.GetString("LogoDelete")
             End Get
         End Property
 

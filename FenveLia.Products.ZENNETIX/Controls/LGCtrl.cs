@@ -30,7 +30,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		private Socket socket = null; // 接続ソケット
 		private int port = 0; // ポート番号
 		private object lockCmd = new object();
-		private bool isFlashWritng = false;
+		private bool isFlashWriting = false;
 		private IPAddress address = null;
 		private System.ComponentModel.IContainer components = null;
 		/// <summary>
@@ -117,9 +117,9 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			EditorBrowsable(EditorBrowsableState.Never),
 			Browsable(false),
 		]
-		public Boolean IsFlashWritng {
-			get { return this.isFlashWritng; }
-			private set { this.isFlashWritng = value; }
+		public Boolean IsFlashWriting {
+			get { return this.isFlashWriting; }
+			private set { this.isFlashWriting = value; }
 		}
 		/// <summary>
 		/// 接続先Address
@@ -233,7 +233,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		/// <param name="mode">モード</param>
 		public void SendLogoImage(int id, Bitmap image, Format format, Mode mode)
 		{
-			this.IsFlashWritng = false;
+			this.IsFlashWriting = false;
 			LogWriteCommand(Command.RegisterLogo, id, format, mode);
 			var list = new List<Byte>(LGConst.GetBytes(Command.RegisterLogo));
 			list.AddRange(BitConverter.GetBytes(12));
@@ -244,7 +244,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			this.SendCommandMessage(packet);
 			// Set only after the unit has accepted RegisterLogo. If SendCommandMessage throws, the
 			// flag stays false and no upload starts.
-			this.IsFlashWritng = true;
+			this.IsFlashWriting = true;
 			Size imageSize = LGConst.ImageSize(format, mode);
 			// 画像を取り込む
 			var data = new byte[image.Width * image.Height * 4];
@@ -271,7 +271,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 				                 cw * 4);
 			}
 			// The upload and the flash poll run on a pool thread, so this method returns before
-			// the flash write ends. Callers track completion through IsFlashWritng and
+			// the flash write ends. Callers track completion through IsFlashWriting and
 			// ThrewException, and handlers run on the pool thread.
 			ThreadPool.QueueUserWorkItem(_ => {
 			                             	try {
@@ -299,7 +299,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			                             			Thread.Sleep(PollInterval);
 			                             			Application.DoEvents();
 			                             			// A state of 0 means the unit has finished. The -1
-			                             			// returned fenvelia malformed reply keeps the loop
+			                             			// returned for a malformed reply keeps the loop
 			                             			// polling until TimeOut (1800000 ms, 30 minutes).
 			                             			isOk = (GetState() == 0);
 			                             		} while (!isOk && sw.ElapsedMilliseconds < TimeOut);
@@ -320,7 +320,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			                             	} finally {
 			                             		// Cleared in finally so the flag drops whether the
 			                             		// upload completes, times out or throws.
-			                             		this.IsFlashWritng = false;
+			                             		this.IsFlashWriting = false;
 			                             	}
 			                             });
 		}
@@ -346,11 +346,10 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			Byte[] packet = list.ToArray();
 			Byte[] data = SendCommand(packet);
 			// An 8-byte header-only reply means the image follows as separate AppendLogoData
-			// packets, which RecieveData collects.
+			// packets, which ReceiveData collects.
 			if (data.Length == 8) {
 				var temp = new List<Byte>();
-				using(var future = new DialogProgress()) {
-					DialogProgress progress = future;
+				using(var progress = new DialogProgress()) {
 					progress.Value = 0;
 					progress.Max = length;
 					progress.Show();
@@ -359,9 +358,9 @@ namespace FenveLia.Products.ZENNETIX.Controls
 					do {
 						Application.DoEvents();
 						int count = temp.Count;
-						temp.AddRange(this.RecieveData());
+						temp.AddRange(this.ReceiveData());
 						// The wait ends once no data has come for ReceiveTimeOut (30 s, as long as
-						// RecieveData waits), so a stalled image does not hold the caller.
+						// ReceiveData waits), so a stalled image does not hold the caller.
 						if (count < temp.Count) {
 							sw.Restart();
 						}
@@ -429,9 +428,9 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(converter));
 			var packet = list.ToArray();
-			var rt = SendCommand(packet);
-			if (rt.Length == 12) {
-				return BitConverter.ToInt32(rt, 8);
+			var recv = SendCommand(packet);
+			if (recv.Length == 12) {
+				return BitConverter.ToInt32(recv, 8);
 			} else {
 				return -1;
 			}
@@ -448,18 +447,18 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(id));
 			Byte[] packet = list.ToArray();
-			var recp = this.SendCommand(packet);
-			if (36 <= recp.Length) {
+			var recv = this.SendCommand(packet);
+			if (36 <= recv.Length) {
 				var logo = new LogoData();
 				// Reply fields are Int16 values at offsets 8 to 18, followed by a 16-byte ASCII
 				// name at offset 20. A shorter reply, such as a Result error, reads as an empty
 				// slot.
-				logo.Enable = BitConverter.ToInt16(recp, 8) == 1;
-				logo.Position = new Point(BitConverter.ToInt16(recp, 10), BitConverter.ToInt16(recp, 12));
-				logo.KeyLevel = BitConverter.ToInt16(recp, 14);
-				logo.Format = ToFormat(BitConverter.ToInt16(recp, 16));
-				logo.Mode = ToMode(BitConverter.ToInt16(recp, 18));
-				String title = Encoding.ASCII.GetString(recp, 20, 16);
+				logo.Enable = BitConverter.ToInt16(recv, 8) == 1;
+				logo.Position = new Point(BitConverter.ToInt16(recv, 10), BitConverter.ToInt16(recv, 12));
+				logo.KeyLevel = BitConverter.ToInt16(recv, 14);
+				logo.Format = ToFormat(BitConverter.ToInt16(recv, 16));
+				logo.Mode = ToMode(BitConverter.ToInt16(recv, 18));
+				String title = Encoding.ASCII.GetString(recv, 20, 16);
 				if (title.IndexOf('\0') >= 0) {
 					// The name is cut at the first NUL and trailing spaces are trimmed. A name
 					// with no NUL keeps all 16 characters as received.
@@ -479,13 +478,13 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			var list = new List<Byte>(LGConst.GetBytes(Command.GetUnitName));
 			list.AddRange(BitConverter.GetBytes(0));
 			Byte[] packet = list.ToArray();
-			var recieve = this.SendCommand(packet);
-			if (8 < recieve.Length) {
-				int value = BitConverter.ToInt32(recieve, 4);
+			var recv = this.SendCommand(packet);
+			if (8 < recv.Length) {
+				int value = BitConverter.ToInt32(recv, 4);
 				// The stated payload length must match the bytes actually received. The last byte
 				// is dropped as the terminator: a 14-byte reply with length 6 yields 5 characters.
-				if (0 < value && (recieve.Length - value == 8)) {
-					return Encoding.ASCII.GetString(recieve, 8, value - 1);
+				if (0 < value && (recv.Length - value == 8)) {
+					return Encoding.ASCII.GetString(recv, 8, value - 1);
 				}
 			}
 			return String.Empty;
@@ -633,7 +632,6 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		{
 			if (this.socket != null) {
 				var list = new List<Byte>();
-				Stopwatch sw = null;
 				// Holding lockCmd across send and receive pairs each reply with its request. The
 				// background upload and the GetState polling share this path.
 				lock (this.lockCmd) {
@@ -646,7 +644,6 @@ namespace FenveLia.Products.ZENNETIX.Controls
 						this.socket.Connect(this.Address, this.port);
 					}
 					this.socket.Send(packet);
-					sw = Stopwatch.StartNew();
 					try {
 						// A NetworkStream built this way does not own the socket, so disposing it
 						// leaves the connection open.
@@ -680,8 +677,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 											remaining -= read;
 										}
 									}
-									if (remaining == 0) {
-									} else {
+									if (remaining != 0) {
 										this.socket.Close();
 										this.socket = null;
 										System.Diagnostics.Trace.WriteLine("切断要求有");
@@ -701,7 +697,6 @@ namespace FenveLia.Products.ZENNETIX.Controls
 						}
 						throw;
 					}
-					sw.Stop();
 				}
 				return list.ToArray();
 			} else {
@@ -794,22 +789,22 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		}
 		private static Socket CreateSocket()
 		{
-			var tw = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
-			tw.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);
-			tw.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.KeepAlive, true);
-			tw.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Debug, true);
-			tw.SetSocketOption(SocketOptionLevel.Tcp, SocketOptionName.Debug, true);
-			tw.ReceiveBufferSize = 65536;
-			tw.SendBufferSize = 65536;
-			return tw;
+			var socket = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+			socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);
+			socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.KeepAlive, true);
+			socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Debug, true);
+			socket.SetSocketOption(SocketOptionLevel.Tcp, SocketOptionName.Debug, true);
+			socket.ReceiveBufferSize = 65536;
+			socket.SendBufferSize = 65536;
+			return socket;
 		}
-		private IList<Byte> RecieveData()
+		private IList<Byte> ReceiveData()
 		{
 			var lists = new List<Byte>();
-			// Waits up to 30 s (30000000 µs) for data. The header is peeked first, so a packet is
+			// Waits up to ReceiveTimeOut (30 s) for data; Poll takes microseconds. The header is peeked first, so a packet is
 			// consumed only once it is fully buffered. Otherwise the data stays queued and an
 			// empty list is returned.
-			if (this.socket.Poll(30000000, SelectMode.SelectRead)) {
+			if (this.socket.Poll(ReceiveTimeOut * 1000, SelectMode.SelectRead)) {
 				if (8 < this.socket.Available) {
 					byte[] headerBuf = new byte[8];
 					this.socket.Receive(headerBuf, SocketFlags.Peek);
@@ -834,9 +829,9 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			var list = new List<Byte>(LGConst.GetBytes(Command.PollCheck));
 			list.AddRange(BitConverter.GetBytes(0));
 			Byte[] packet = list.ToArray();
-			var recp = this.SendCommand(packet);
-			if (recp.Length == 12) {
-				return BitConverter.ToInt32(recp, 8);
+			var recv = this.SendCommand(packet);
+			if (recv.Length == 12) {
+				return BitConverter.ToInt32(recv, 8);
 			} else {
 				return -1;
 			}

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 namespace FenveLia.Products.ZENNETIX.Controls {
 	/// <summary>
 	/// The panel of one converter: the logo assigned to it, that logo's position and key level, and
-	/// the keyer switch. A change made by the user raises AssignChenged or KeyerChanged; a value set
+	/// the keyer switch. A change made by the user raises AssignChanged or KeyerChanged; a value set
 	/// by code raises nothing.
 	/// </summary>
 	public class LogoDisplayPanel : UserControl {
@@ -20,7 +20,7 @@ namespace FenveLia.Products.ZENNETIX.Controls {
 		private int keyLevel;
 		private bool setting;
 
-		public event EventHandler AssignChenged;
+		public event EventHandler AssignChanged;
 		public event EventHandler KeyerChanged;
 
 		public LogoDisplayPanel()
@@ -38,7 +38,7 @@ namespace FenveLia.Products.ZENNETIX.Controls {
 			this.cmbLogo.SelectedIndexChanged += (s, e) => {
 				if (this.cmbLogo.SelectedIndex < 0) return;
 				this.assign = this.ids[this.cmbLogo.SelectedIndex];
-				if (!this.setting && this.AssignChenged != null) this.AssignChenged(this, EventArgs.Empty);
+				if (!this.setting && this.AssignChanged != null) this.AssignChanged(this, EventArgs.Empty);
 			};
 			this.chkKeyer.CheckedChanged += (s, e) => {
 				if (!this.setting && this.KeyerChanged != null) this.KeyerChanged(this, EventArgs.Empty);
