@@ -1,11 +1,10 @@
 Public Class AboutDialog
-    Private Sub About_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim ASSEMBLY As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo = My.Application.Info
-        Me.lblVersion.Text = My.Resources.LabelVersion + ASSEMBLY.Version.ToString(3)
-        Me.lblProduct.Text = ASSEMBLY.ProductName
-        Me.lblCopyright.Text = ASSEMBLY.Copyright()
-        Me.lblCompany.Text = ASSEMBLY.CompanyName()
-        ASSEMBLY = Nothing
+    Private Sub AboutDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim info As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo = My.Application.Info
+        Me.lblVersion.Text = My.Resources.LabelVersion + info.Version.ToString(3)
+        Me.lblProduct.Text = info.ProductName
+        Me.lblCopyright.Text = info.Copyright
+        Me.lblCompany.Text = info.CompanyName
     End Sub
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = Windows.Forms.DialogResult.OK

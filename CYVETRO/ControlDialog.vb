@@ -65,7 +65,6 @@ Public NotInheritable Class ControlDialog
                 End With
                 With Me.lgDisplay2
                     assign = ctrl.GetAssign(1)
-                    .Assign = assign
                     data = ctrl.GetLogoInfo(assign)
                     .Assign = assign
                     .SetPosition(data.Position)

@@ -149,7 +149,7 @@ Public NotInheritable Class LogoEditForm
   Friend Property LogoImage() As Bitmap
     Get
       Dim fmt As Integer = cmbFormat.SelectedIndex
-      Dim sel As Double = cmbKeyMode.SelectedIndex + 1
+      Dim sel As Integer = cmbKeyMode.SelectedIndex + 1
       Using ResizeImage As Bitmap = If(sel = 1, imgMixed.Mixed, _
                                         If(sel = 2, imgSelf.Mixed, _
                                                     imgSelf.Fill))
@@ -272,7 +272,7 @@ Public NotInheritable Class LogoEditForm
           End If
           imgSelf.Dispose()
         End If
-        Using self As Bitmap = (LoadedImage.Fill)
+        Using self As Bitmap = LoadedImage.Fill
           imgSelf = New FillKeyImage(self, _
                                      CreateSelfKey(self, Color.Black))
         End Using
@@ -432,14 +432,6 @@ Public NotInheritable Class LogoEditForm
                             )
               Using g As Graphics = Graphics.FromImage(Key), _
                     attr As New ImageAttributes()
-                Dim matrix As New ColorMatrix()
-                Dim i, j As Integer
-                Const Change As Single = 1 / 3.0F
-                For i = 0 To 2
-                  For j = 0 To 2
-                    matrix(i, j) = Change
-                  Next
-                Next
                 attr.SetColorMatrix(matrix)
                 g.DrawImage(imgKey, _
                             New Rectangle(0, 0, imgKey.Width, imgKey.Height), _
@@ -516,7 +508,7 @@ Public NotInheritable Class LogoEditForm
     GC.Collect()
   End Sub
 
-  Private Sub FormLogoEdit_FormClosed(sender As Object, _
+  Private Sub LogoEditForm_FormClosed(sender As Object, _
                                       e As System.Windows.Forms.FormClosedEventArgs _
                                       ) Handles Me.FormClosed
     My.Settings.SDPixelRate = Me.chkCorrSD.Checked
@@ -525,7 +517,7 @@ Public NotInheritable Class LogoEditForm
   ''' <summary>
   ''' UpdateSize runs again here because the panel size depends on the final form size.
   ''' </summary>
-  Private Sub FormEditLogo_Shown(sender As System.Object, _
+  Private Sub LogoEditForm_Shown(sender As System.Object, _
                                  e As System.EventArgs _
                                  ) _
               Handles Me.Shown
@@ -582,7 +574,7 @@ Public NotInheritable Class LogoEditForm
     ChangePreview()
   End Sub
 
-  Private Sub RegLogo_SizeChanged(sender As Object, e As System.EventArgs) _
+  Private Sub LogoEditForm_SizeChanged(sender As Object, e As System.EventArgs) _
           Handles Me.SizeChanged
     UpdateSize()
   End Sub
@@ -776,31 +768,31 @@ Public NotInheritable Class LogoEditForm
       .FilterIndex = My.Settings.LastFillSave
       .FileName = CorrectPath(txtTitle.Text)
       If .ShowDialog() = Windows.Forms.DialogResult.OK Then
-        Dim Extension As String = .FileName
+        Dim FileName As String = .FileName
         My.Settings.LastFillSave = .FilterIndex
         Select Case .FilterIndex
           Case 1
             Using SaveImage As Bitmap = imgSelf.Fill
-              SaveImage.Save(Extension, _
+              SaveImage.Save(FileName, _
                              Imaging.ImageFormat.Bmp
                              )
             End Using
           Case 2
             Using SaveImage As Bitmap = imgMixed.Mixed, _
                   tga As New Targa(SaveImage)
-              tga.Save(Extension, _
+              tga.Save(FileName, _
                        False
                        )
             End Using
           Case 3
             Using SaveImage As Bitmap = imgMixed.Mixed
-              SaveImage.Save(Extension, _
+              SaveImage.Save(FileName, _
                              Imaging.ImageFormat.Png
                              )
             End Using
           Case Else
             Using SaveImage As Bitmap = imgSelf.Mixed
-              SaveImage.Save(Extension, _
+              SaveImage.Save(FileName, _
                              Imaging.ImageFormat.Bmp
                              )
             End Using
@@ -822,20 +814,20 @@ Public NotInheritable Class LogoEditForm
   ''' by 135/144 (720 becomes 675), and any other index gives an unscaled copy.
   ''' </summary>
   Private Function StretchImage(image As Bitmap) As Bitmap
-    Dim rect As New RectangleF(0, 0, 1, 1)
-    Dim ot As Single = 1.0F
+    Dim rect As RectangleF
+    Dim ratio As Single = 1.0F
     If image Is Nothing Then Return image
     Select Case Format
       Case 0
-        ot = 200 / 180
+        ratio = 200 / 180
       Case 1
-        ot = 135 / 144
+        ratio = 135 / 144
 
       Case Else
     End Select
     rect = New RectangleF(0, _
                           0, _
-                          image.Width * ot, _
+                          image.Width * ratio, _
                           image.Height)
     Dim Result As New Bitmap(CInt(rect.Width), _
                              CInt(rect.Height), _
@@ -845,7 +837,6 @@ Public NotInheritable Class LogoEditForm
     Using g As Graphics = Graphics.FromImage(Result)
       g.InterpolationMode = InterpolationMode.High
       g.DrawImage(image, rect)
-      g.Dispose()
     End Using
     Return Result
   End Function
@@ -932,25 +923,20 @@ Public NotInheritable Class LogoEditForm
                                                 )
     Result.UnlockBits(fillData)
 
-    fillData = Nothing
-    fillbuf = Nothing
-    keybuf = Nothing
     GC.Collect()
     Return Result
   End Function
 
   Private Function MixFillKeyLeave(fill As Bitmap, key As Bitmap) As Bitmap
-    Dim Result As Bitmap = Nothing
-    Dim fillData As Imaging.BitmapData = Nothing
+    Dim Result As Bitmap
+    Dim fillData As Imaging.BitmapData
     Dim buf, keybuf As Byte()
-    ReDim buf(0)
-    ReDim keybuf(0)
     Dim x, y As Integer
     Dim i, k As Integer
     Dim w, h As Integer
     w = Math.Min(fill.Width, key.Width)
     h = Math.Min(fill.Height, key.Height)
-    Result = (TryCast(fill.Clone(), Bitmap))
+    Result = CType(fill.Clone(), Bitmap)
     Dim bounds As New Rectangle(0, 0, Result.Width, Result.Height)
 
     'fillbuf=result
@@ -1008,7 +994,7 @@ Public NotInheritable Class LogoEditForm
   ''' Size labels come from Common.ModeStrings, up to the shorter of the two lists. SD correction is
   ''' restored from settings only when no preview image is preset.
   ''' </summary>
-  Private Sub FormEditLogo_Load(sender As System.Object, _
+  Private Sub LogoEditForm_Load(sender As System.Object, _
                                         e As System.EventArgs _
                         ) Handles Me.Load
     For i As Integer = 0 To Math.Min(Common.ModeStrings.Length, _
@@ -1100,9 +1086,6 @@ Public NotInheritable Class LogoEditForm
     Runtime.InteropServices.Marshal.Copy(ImageData, 0, BmpData.Scan0, ImageData.Length)
     'ロック解放
     Result.UnlockBits(BmpData)
-    'メモリ解放
-    ReDim ImageData(0)
-    Erase ImageData
     'ガベージコレクション
     GC.Collect()
     'セルフキー返却
@@ -1113,20 +1096,19 @@ Public NotInheritable Class LogoEditForm
     '結果オブジェクト生成
     Dim result As Bitmap = New Bitmap(original.Width, original.Height, Imaging.PixelFormat.Format32bppRgb)
     'オリジナルからコピー
-    Dim picdatas(0) As Byte
-    Array.Resize(picdatas, result.Width * result.Height * 4)
+    Dim picdatas(result.Width * result.Height * 4 - 1) As Byte
     Dim BmpData As Imaging.BitmapData
     BmpData = original.LockBits(New Rectangle(0, 0, result.Width, result.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppRgb)
     Runtime.InteropServices.Marshal.Copy(BmpData.Scan0, picdatas, 0, picdatas.Length)
     original.UnlockBits(BmpData)
     'グレースケールにする
     Dim i As Integer
-    Dim grayl As Byte
+    Dim gray As Byte
     For i = 0 To picdatas.Length - 1 Step 4
-      grayl = CType((CInt(picdatas(i)) * 76 + CInt(picdatas(i + 1)) * 150 + CInt(picdatas(i + 2)) * 29) >> 8, Byte)
-      picdatas(i) = grayl
-      picdatas(i + 1) = grayl
-      picdatas(i + 2) = grayl
+      gray = CType((CInt(picdatas(i)) * 76 + CInt(picdatas(i + 1)) * 150 + CInt(picdatas(i + 2)) * 29) >> 8, Byte)
+      picdatas(i) = gray
+      picdatas(i + 1) = gray
+      picdatas(i + 2) = gray
     Next
     BmpData = result.LockBits(New Rectangle(0, 0, result.Width, result.Height), Imaging.ImageLockMode.WriteOnly, Imaging.PixelFormat.Format32bppRgb)
     Runtime.InteropServices.Marshal.Copy(picdatas, 0, BmpData.Scan0, picdatas.Length)
@@ -1144,7 +1126,6 @@ Public NotInheritable Class LogoEditForm
       ElseIf s(0) < 32 OrElse s(0) > 63 Then
         e.Handled = True
       End If
-      s = Nothing
     End If
   End Sub
 

@@ -67,7 +67,6 @@ Public NotInheritable Class MainForm
             End If
             Common.DeviceIP.Remove(IPa)
             MenuCheck()
-            IPa = Nothing
         End If
     End Sub
 
@@ -140,7 +139,6 @@ Public NotInheritable Class MainForm
                     Threading.Thread.Sleep(500)
                 End While
                 wf.Dispose()
-                wf = Nothing
 
                 Dim li As LogoData
                 Try
@@ -187,7 +185,6 @@ Public NotInheritable Class MainForm
             End If
         End With
         EditDlg.Dispose()
-        EditDlg = Nothing
         MenuCheck()
     End Sub
 
@@ -313,7 +310,7 @@ Public NotInheritable Class MainForm
                         ' Free space grows by the old sector need minus the new one. For example,
                         ' old 4 and new 6 sectors lowers the bar by 2.
                         prgFreeSpace.Value += (LGConst.GetNeedSectors(TmpFormat, TmpMode) - LGConst.GetNeedSectors(My.Common.ToFormat(.Format), My.Common.ToMode(.Mode)))
-                        My.Settings.LastFormat = My.Common.ToFormat(li.Format)
+                        My.Settings.LastFormat = li.Format
                         My.Settings.LastMode = li.Mode
                     Else
                         ' A slot that reads as disabled after the edit is dropped. Its old sectors
@@ -405,19 +402,19 @@ Public NotInheritable Class MainForm
         colLogoMode.Tag = ListViewItemComparer.CompareMode.Mode
 
         'ダブルバッファリングを有効にする
-        Dim LVcStls As Integer = CInt(NativeMethods.SendMessage( _
+        Dim exStyle As Integer = CInt(NativeMethods.SendMessage( _
             New Runtime.InteropServices.HandleRef(lvLogoInfo, lvLogoInfo.Handle), _
             &H1037, _
             IntPtr.Zero, _
             IntPtr.Zero))
         ' The current extended style is read and the bit is OR-ed in, so the other extended styles
         ' are kept.
-        LVcStls = LVcStls Or &H10000
+        exStyle = exStyle Or &H10000
         NativeMethods.SendMessage( _
             New Runtime.InteropServices.HandleRef(lvLogoInfo, lvLogoInfo.Handle), _
             &H1036, _
             IntPtr.Zero, _
-            New IntPtr(LVcStls))
+            New IntPtr(exStyle))
         ' Trace output is sent to the application log's listeners as well.
         Trace.Listeners.AddRange(My.Application.Log.TraceSource.Listeners)
     End Sub
@@ -478,8 +475,6 @@ Public NotInheritable Class MainForm
         lvLogoInfo.Sorting = st
         lvLogoInfo.ListViewItemSorter = comparer
         OldColumn = e.Column
-
-        comparer = Nothing
     End Sub
 
     Private Sub lvDevice_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvDevice.KeyUp
@@ -493,9 +488,9 @@ Public NotInheritable Class MainForm
         '取得している番号を可視化する
 
         Using prg As New Progress
-            ' The free-space bar is set to 960 and filled. AddListItem then subtracts the sectors
-            ' of each logo found.
-            Max = 960
+            ' The free-space bar is set to all of the unit's sectors and filled. AddListItem then
+            ' subtracts the sectors of each logo found.
+            Max = LGConst.MaxSectors
             SetMax(Max)
             SetValue(Max)
             prg.Max = Math.Min(Max, 256)
@@ -666,7 +661,7 @@ Public NotInheritable Class MainForm
     End Sub
 
     Private Sub mnuLogoCtrl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoCtrl.Click
-        Dim li As New LogoData
+        Dim li As LogoData
         Dim slist = New Generic.SortedList(Of Integer, LogoData)
         For Each lvi As ListViewItem In lvLogoInfo.Items
             ' The list text is one-based. GetLogoInfo takes the zero-based slot, while slist is
@@ -752,7 +747,6 @@ Public NotInheritable Class MainForm
         lvDevice.Sorting = st
         lvDevice.ListViewItemSorter = comparer
         OldColumn = e.Column
-        comparer = Nothing
     End Sub
 
     Private Sub mnuItemDevice_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuItemDevice.Opening

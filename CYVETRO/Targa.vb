@@ -136,7 +136,7 @@ Public Class Targa
         header.Width = CType(_image.Width, UInt16)
         header.Height = CType(_image.Height, UInt16)
         header.Pixels = 32
-        header.DescType = &H28 Or 0
+        header.DescType = &H28
 
         ReDim data(Marshal.SizeOf(header) - 1)
 
@@ -240,9 +240,9 @@ Public Class Targa
             '画像ファイル用意
             Select Case _header.Pixels
                 Case &H18   '24bitRGBカラー
-                    _image = New Bitmap(CType(_header.Width, Integer), CType(_header.Height, Integer), Imaging.PixelFormat.Format24bppRgb)
+                    _image = New Bitmap(_header.Width, _header.Height, Imaging.PixelFormat.Format24bppRgb)
                 Case &H20   '32bitARGBカラー
-                    _image = New Bitmap(CType(_header.Width, Integer), CType(_header.Height, Integer), Imaging.PixelFormat.Format32bppArgb)
+                    _image = New Bitmap(_header.Width, _header.Height, Imaging.PixelFormat.Format32bppArgb)
                 Case Else
                     Throw New NotSupportedException
             End Select
@@ -252,7 +252,7 @@ Public Class Targa
                     ReDim data((_image.Width * _image.Height * _header.Pixels >> 3) - 1)
                     fs.Read(data, 0, data.Length)
                 Case ImageType.TureColotRLE
-                    data = DecodeRLE(fs, _image.Width, _image.Height, CType(_header.Pixels >> 3, Byte))
+                    data = DecodeRLE(fs, _image.Width, _image.Height, _header.Pixels >> 3)
             End Select
 
             If data.Length = 0 Then Throw New NotSupportedException

@@ -1,6 +1,6 @@
 Public Class WaitForm
 
-Private Sub FormWait_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+Private Sub WaitForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
     Me.timRefresh.Enabled = True
   End Sub
   Public Property Message() As String
