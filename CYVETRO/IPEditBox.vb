@@ -145,7 +145,7 @@ Public Class IPEditBox
             Dim Ip As New IPAddress(0)
             If System.Net.IPAddress.TryParse(value, Ip) Then
                 If Ip.AddressFamily = Sockets.AddressFamily.InterNetwork Then
-                    IPAddress = System.Net.IPAddress.Parse(value)
+                    IPAddress = Ip
                 End If
             Else
                 If value = "" Then

@@ -37,8 +37,7 @@ Partial Class MyApplication
         My.Settings.Upgrade()
         If System.IO.Directory.Exists(parentDir.FullName) Then
             ' Every sibling of the current settings folder is deleted, whatever its name.
-            Dim targetDir() = System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Where(Of System.IO.DirectoryInfo) _
-                (parentDir.GetDirectories(), Function(subdir As System.IO.DirectoryInfo) subdir.Name <> exeConfigDirName))
+            Dim targetDir() = parentDir.GetDirectories().Where(Function(subdir) subdir.Name <> exeConfigDirName).ToArray()
             For Each subdir As System.IO.DirectoryInfo In targetDir
                 ' A folder that cannot be deleted is skipped, so startup still continues.
                 Try

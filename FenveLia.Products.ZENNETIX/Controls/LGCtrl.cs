@@ -140,7 +140,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public Boolean GetKeyerState(int converter)
 		{
 			LogWriteCommand(Command.GetKeyer, converter);
-			var list = new List<Byte>(LGConst.GetBytes(Command.GetKeyer));
+			var list = new List<Byte>(Command.GetKeyer.GetBytes());
 			// Every packet is a 4-byte command, a 4-byte payload length and the payload. The
 			// length excludes the 8-byte header. BitConverter writes in machine byte order, which
 			// is little-endian on x86 and x64.
@@ -164,7 +164,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public void SetPosition(int id, Point position)
 		{
 			LogWriteCommand(Command.SetPosition, id, position);
-			var list = new List<Byte>(LGConst.GetBytes(Command.SetPosition));
+			var list = new List<Byte>(Command.SetPosition.GetBytes());
 			list.AddRange(BitConverter.GetBytes(12));
 			list.AddRange(BitConverter.GetBytes(id));
 			list.AddRange(BitConverter.GetBytes(position.X));
@@ -180,7 +180,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public void SetKeyLevel(int id, int level)
 		{
 			LogWriteCommand(Command.SetKeyLevel, id, level);
-			var list = new List<Byte>(LGConst.GetBytes(Command.SetKeyLevel));
+			var list = new List<Byte>(Command.SetKeyLevel.GetBytes());
 			list.AddRange(BitConverter.GetBytes(8));
 			list.AddRange(BitConverter.GetBytes(id));
 			list.AddRange(BitConverter.GetBytes(level));
@@ -196,7 +196,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public void SetInserter(int converter, int id, Boolean output)
 		{
 			LogWriteCommand(Command.SetInserter, id, output);
-			var list = new List<Byte>(LGConst.GetBytes(Command.SetInserter));
+			var list = new List<Byte>(Command.SetInserter.GetBytes());
 			list.AddRange(BitConverter.GetBytes(12));
 			list.AddRange(BitConverter.GetBytes(converter));
 			list.AddRange(BitConverter.GetBytes(id));
@@ -214,7 +214,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			// SetLogoNameの転送フィールド数が16文字だが最低1byte足して17文字転送しないと表示がおかしくなるので、ここで短くしておく
 			title = title.Substring(0, Math.Min(title.Length, MaxNameLength));
 			LogWriteCommand(Command.SetLogoName, id, title);
-			var list = new List<Byte>(LGConst.GetBytes(Command.SetLogoName));
+			var list = new List<Byte>(Command.SetLogoName.GetBytes());
 			// The length field counts the 4-byte id, the name and its terminating NUL. For
 			// example, "ABC" gives 8. With MaxNameLength at 15, the name field never exceeds 16
 			// bytes. Encoding.ASCII turns non-ASCII characters into '?'.
@@ -235,7 +235,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		{
 			this.IsFlashWriting = false;
 			LogWriteCommand(Command.RegisterLogo, id, format, mode);
-			var list = new List<Byte>(LGConst.GetBytes(Command.RegisterLogo));
+			var list = new List<Byte>(Command.RegisterLogo.GetBytes());
 			list.AddRange(BitConverter.GetBytes(12));
 			list.AddRange(BitConverter.GetBytes(id));
 			list.AddRange(BitConverter.GetBytes(ToInt32(format)));
@@ -279,7 +279,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			                             		var temp = new List<Byte>(buf);
 			                             		do {
 			                             			list.Clear();
-			                             			list.AddRange(LGConst.GetBytes(Command.AppendLogoData));
+			                             			list.AddRange(Command.AppendLogoData.GetBytes());
 			                             			// Splits the buffer into AppendLogoData packets of
 			                             			// at most 32768 bytes. For example, 100000 bytes go
 			                             			// out as 32768, 32768, 32768 and 1696. A zero-length
@@ -340,7 +340,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 			int h = size.Height;
 			int length = w * h * 4;
 			LogWriteCommand(Command.GetLogoData, id, format, mode);
-			var list = new List<Byte>(LGConst.GetBytes(Command.GetLogoData));
+			var list = new List<Byte>(Command.GetLogoData.GetBytes());
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(id));
 			Byte[] packet = list.ToArray();
@@ -410,7 +410,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public void Delete(int id)
 		{
 			LogWriteCommand(Command.DeleteLogoInfo, id);
-			var list = new List<Byte>(LGConst.GetBytes(Command.DeleteLogoInfo));
+			var list = new List<Byte>(Command.DeleteLogoInfo.GetBytes());
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(id));
 			Byte[] packet = list.ToArray();
@@ -424,7 +424,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public int GetAssign(int converter)
 		{
 			LogWriteCommand(Command.GetAssign, converter);
-			var list = new List<Byte>(LGConst.GetBytes(Command.GetAssign));
+			var list = new List<Byte>(Command.GetAssign.GetBytes());
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(converter));
 			var packet = list.ToArray();
@@ -443,7 +443,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public LogoData GetLogoInfo(int id)
 		{
 			LogWriteCommand(Command.GetLogoInfo, id);
-			var list = new List<Byte>(LGConst.GetBytes(Command.GetLogoInfo));
+			var list = new List<Byte>(Command.GetLogoInfo.GetBytes());
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(id));
 			Byte[] packet = list.ToArray();
@@ -475,7 +475,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public String GetUnitName()
 		{
 			LogWriteCommand(Command.GetUnitName);
-			var list = new List<Byte>(LGConst.GetBytes(Command.GetUnitName));
+			var list = new List<Byte>(Command.GetUnitName.GetBytes());
 			list.AddRange(BitConverter.GetBytes(0));
 			Byte[] packet = list.ToArray();
 			var recv = this.SendCommand(packet);
@@ -588,7 +588,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public int GetConvFormat(int converter)
 		{
 			LogWriteCommand(Command.GetConvFormat, converter);
-			var list = new List<Byte>(LGConst.GetBytes(Command.GetConvFormat));
+			var list = new List<Byte>(Command.GetConvFormat.GetBytes());
 			list.AddRange(BitConverter.GetBytes(4));
 			list.AddRange(BitConverter.GetBytes(converter));
 			var recv = SendCommand(list.ToArray());
@@ -604,7 +604,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		public void Delete()
 		{
 			LogWriteCommand(Command.ClearAllLogos);
-			var list = new List<Byte>(LGConst.GetBytes(Command.ClearAllLogos));
+			var list = new List<Byte>(Command.ClearAllLogos.GetBytes());
 			list.AddRange(BitConverter.GetBytes(0));
 			Byte[] packet = list.ToArray();
 			this.SendCommand(packet);
@@ -826,7 +826,7 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		
 		public int GetState()
 		{
-			var list = new List<Byte>(LGConst.GetBytes(Command.PollCheck));
+			var list = new List<Byte>(Command.PollCheck.GetBytes());
 			list.AddRange(BitConverter.GetBytes(0));
 			Byte[] packet = list.ToArray();
 			var recv = this.SendCommand(packet);
