@@ -801,9 +801,9 @@ namespace FenveLia.Products.ZENNETIX.Controls
 		private IList<Byte> ReceiveData()
 		{
 			var lists = new List<Byte>();
-			// Waits up to ReceiveTimeOut (30 s) for data; Poll takes microseconds. The header is peeked first, so a packet is
-			// consumed only once it is fully buffered. Otherwise the data stays queued and an
-			// empty list is returned.
+			// Waits up to ReceiveTimeOut (30 s) for data; Poll takes microseconds. The header is
+			// peeked first, so a packet is consumed only once it is fully buffered. Otherwise the
+			// data stays queued and an empty list is returned.
 			if (this.socket.Poll(ReceiveTimeOut * 1000, SelectMode.SelectRead)) {
 				if (8 < this.socket.Available) {
 					byte[] headerBuf = new byte[8];
